@@ -1,0 +1,6 @@
+Module ExceptionHandler
+
+    Public Sub HandleException(ByRef ex As Exception, Optional ByVal AdditionalMsg As String = Nothing)
+    End Sub
+
+End Module
