@@ -114,6 +114,17 @@ Module AddInExcelEvents
         End If
     End Sub
 
+    ''' <summary>
+    ''' Hooks the Application's sheet and workbook events to the handlers above.
+    ''' </summary>
+    Public Sub AddExcelEventsHandler()
+        AddHandler ExcelApplication.SheetActivate, AddressOf SheetActivate
+        AddHandler ExcelApplication.SheetSelectionChange, AddressOf SheetSelectionChange
+        AddHandler ExcelApplication.SheetChange, AddressOf SheetChange
+        AddHandler ExcelApplication.WorkbookOpen, AddressOf WorkbookOpen
+        AddHandler ExcelApplication.WorkbookBeforeClose, AddressOf WorkbookBeforeClose
+    End Sub
+
     Public Sub SetEnableExcelEventHandlerValue(ByVal NewValue As Boolean)
         EnableExcelEventsHandler = NewValue
     End Sub

@@ -7,7 +7,7 @@ Imports System.Math
 Imports Microsoft.Office
 Imports Microsoft.Office.Interop
 Imports Microsoft.Office.Interop.Excel
-Imports CyroNex.ExcelFrameworkSupport
+Imports CyroNex.ExcelObjectsHandlers
 
 
 #End Region

@@ -156,7 +156,7 @@ Module TestplanSupport
     ' TPStartRow, TPStartColumn, TPLastRow, TPLastColumn
     ' if not found then a messagebox is optionally displayed
 
-    Public Function LocateTestPlan(ByVal SheetName As String, ByVal ReportError As Boolean) As Boolean
+    Public Function LocateTestPlan(ByVal SheetName As String, Optional ByVal ReportError As Boolean = False) As Boolean
         If SheetName = Nothing Then Return False
         If Not ExcelObjectsHandlers.SheetExists(SheetName) Then Return False
         ' The globals are passed ByRef, so a found header location is written straight into

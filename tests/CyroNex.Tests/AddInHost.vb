@@ -1,0 +1,137 @@
+Imports Microsoft.Office.Core
+Imports Microsoft.Win32
+Imports Excel = Microsoft.Office.Interop.Excel
+
+''' <summary>A ribbon control as Excel hands it to the callbacks.</summary>
+Public Class RibbonControl
+    Implements IRibbonControl
+    Private ReadOnly ControlId As String
+
+    Public Sub New(ByVal Id As String)
+        ControlId = Id
+    End Sub
+
+    Public ReadOnly Property Id As String Implements IRibbonControl.Id
+        Get
+            Return ControlId
+        End Get
+    End Property
+End Class
+
+''' <summary>Counts Invalidate calls as Excel's ribbon would re-ask its callbacks.</summary>
+Public Class RibbonUI
+    Implements IRibbonUI
+    Public Invalidated As Integer
+
+    Public Sub Invalidate() Implements IRibbonUI.Invalidate
+        Invalidated += 1
+    End Sub
+End Class
+
+''' <summary>
+''' Joins the add-in to the Excel stand-in as Excel does, with the add-in's registry values
+''' written as the setup writes them, and a scratch SystemDrive for the cache folder.
+''' </summary>
+Public Class AddInHost
+    Implements IDisposable
+    Public Const RegPath As String = "SOFTWARE\DalrefenTestplanTrackingExcelAddIn"
+    Public ReadOnly App As New Excel.Application()
+    Public ReadOnly AddIn As New CyroNex.Connect()
+    Public ReadOnly Scratch As String
+    Public ReadOnly Ribbon As New RibbonUI()
+
+    Public Sub New(Optional ByVal Version As String = "12.0", Optional ByVal Settings As Integer = 31, Optional ByVal WriteRegistry As Boolean = True)
+        Scratch = IO.Path.Combine(IO.Path.GetTempPath(), "cyronex-test-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(Scratch)
+        Environment.SetEnvironmentVariable("SystemDrive", Scratch)
+        Registry.CurrentUser.DeleteSubKeyTree(RegPath, False)
+        If WriteRegistry Then
+            Using Key = Registry.CurrentUser.CreateSubKey(RegPath)
+                Key.SetValue("Settings", Settings, RegistryValueKind.DWord)
+                Key.SetValue("DefaultUCDBVer", 0, RegistryValueKind.DWord)
+                Key.SetValue("RuleSyntax", 1, RegistryValueKind.DWord)
+                Key.SetValue("xmlMarkup", IO.Path.Combine(RepoRoot(), "002_CyroNex", "resources", "CustomUI.xml"))
+            End Using
+        End If
+        App.Version = Version
+        App.Workbooks.Add()
+        AddIn.OnConnection(App, Extensibility.ext_ConnectMode.ext_cm_Startup, Nothing, Nothing)
+        AddIn.OnAddInsUpdate(Nothing)
+        AddIn.OnStartupComplete(Nothing)
+        If CDbl(Version) >= 12 Then AddIn.RibbonOnLoad(Ribbon)
+    End Sub
+
+    Public Shared Function RepoRoot() As String
+        Dim Dir = AppDomain.CurrentDomain.BaseDirectory
+        While Not IO.Directory.Exists(IO.Path.Combine(Dir, "002_CyroNex"))
+            Dir = IO.Path.GetDirectoryName(Dir.TrimEnd(IO.Path.DirectorySeparatorChar))
+        End While
+        Return Dir
+    End Function
+
+    Public ReadOnly Property Sheet As Object
+        Get
+            Return App.ActiveSheet
+        End Get
+    End Property
+
+    ''' <summary>Types rows of values from a cell on, as a user would.</summary>
+    Public Sub Fill(ByVal TopLeft As String, ByVal ParamArray Rows As String())
+        Dim Start As Excel.Range = App.ActiveSheet.Range(TopLeft)
+        For R As Integer = 0 To Rows.Length - 1
+            Dim Values = Rows(R).Split("|"c)
+            For C As Integer = 0 To Values.Length - 1
+                App.ActiveSheet.Cells(Start.Row + R, Start.Column + C).Value = Values(C)
+            Next
+        Next
+    End Sub
+
+    ''' <summary>A plan as the New command lays it out: bold titles at B3 and sections below.</summary>
+    Public Sub Plan(ByVal Titles As String, ByVal ParamArray Rows As String())
+        Fill("B3", {Titles}.Concat(Rows).ToArray())
+        For C As Integer = 0 To Titles.Split("|"c).Length - 1
+            App.ActiveSheet.Cells(3, 2 + C).Font.Bold = True
+        Next
+    End Sub
+
+    Public Function Cell(ByVal Row As Integer, ByVal Column As Integer, Optional ByVal SheetName As String = Nothing) As String
+        Dim Target = If(SheetName Is Nothing, App.ActiveSheet, App.Sheets(SheetName))
+        Return If(Target.Cells(Row, Column).Value Is Nothing, Nothing, CStr(Target.Cells(Row, Column).Value))
+    End Function
+
+    ''' <summary>The values of a column from a row down to the first empty cell.</summary>
+    Public Function Column(ByVal Col As Integer, Optional ByVal FromRow As Integer = 4, Optional ByVal SheetName As String = Nothing) As String
+        Dim Values As New List(Of String)
+        Dim R = FromRow
+        While Cell(R, Col, SheetName) IsNot Nothing
+            Values.Add(Cell(R, Col, SheetName))
+            R += 1
+        End While
+        Return String.Join(",", Values)
+    End Function
+
+    Public Sub SelectRange(ByVal Address As String)
+        App.ActiveSheet.Range(Address).Select()
+    End Sub
+
+    Public Sub Click(ByVal Id As String)
+        AddIn.TabEventsHandler(New RibbonControl(Id))
+    End Sub
+
+    Public Function Enabled(ByVal Id As String) As Boolean
+        Return AddIn.GetTabItemEnabled(New RibbonControl(Id))
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each Form In Application.OpenForms.Cast(Of Form)().ToList()
+            Form.Close()
+        Next
+        AddIn.OnBeginShutdown(Nothing)
+        AddIn.OnDisconnection(Extensibility.ext_DisconnectMode.ext_dm_HostShutdown, Nothing)
+        Registry.CurrentUser.DeleteSubKeyTree(RegPath, False)
+        Try
+            IO.Directory.Delete(Scratch, True)
+        Catch
+        End Try
+    End Sub
+End Class

@@ -1,0 +1,87 @@
+Imports System.Windows.Forms
+
+''' <summary>
+''' Answers the dialogs a command opens, in order: each answer gets the first open form that
+''' it is shown to and returns True once it has dealt with it. Message boxes are answered by
+''' the caption of a button. What was seen is kept for the test to read.
+''' </summary>
+Public Class Dialogs
+    Implements IDisposable
+    Private ReadOnly Answers As New Queue(Of Func(Of Form, Boolean))
+    Private ReadOnly Ticker As New Timer() With {.Interval = 50}
+    Public ReadOnly Seen As New List(Of String)
+    Private ReadOnly Handled As New HashSet(Of Form)
+
+    Public Sub New(ByVal ParamArray Answer As Func(Of Form, Boolean)())
+        For Each A In Answer
+            Answers.Enqueue(A)
+        Next
+        AddHandler Ticker.Tick, AddressOf Tick
+        Ticker.Start()
+    End Sub
+
+    Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
+        For Each Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If Not Form.Visible OrElse Handled.Contains(Form) Then Continue For
+            Dim Text = Form.Text & ": " & String.Join(" ", AllControls(Form).Where(Function(c) TypeOf c Is Label).Select(Function(c) c.Text))
+            If Answers.Count = 0 Then
+                Seen.Add("unanswered " & Text)
+                Handled.Add(Form)
+                Form.Close()
+                Continue For
+            End If
+            If Answers.Peek()(Form) Then
+                Seen.Add(Text)
+                Answers.Dequeue()
+                Handled.Add(Form)
+            End If
+        Next
+    End Sub
+
+    Public Shared Function AllControls(ByVal Parent As Control) As IEnumerable(Of Control)
+        Return Parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
+
+    Public Shared Function Find(Of T As Control)(ByVal Form As Form, ByVal Name As String) As T
+        Return CType(Form.Controls.Find(Name, True).First(), T)
+    End Function
+
+    ''' <summary>Presses the button whose caption (without the access-key ampersand) is Caption.</summary>
+    Public Shared Function Press(ByVal Caption As String) As Func(Of Form, Boolean)
+        Return Function(Form)
+                   Dim Button = AllControls(Form).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = Caption)
+                   If Button Is Nothing Then Return False
+                   Button.PerformClick()
+                   Return True
+               End Function
+    End Function
+
+    ''' <summary>Works on a form of the given type.</summary>
+    Public Shared Function OnForm(Of T As Form)(ByVal Work As Action(Of T)) As Func(Of Form, Boolean)
+        Return Function(Form)
+                   If Not TypeOf Form Is T Then Return False
+                   Work(CType(Form, T))
+                   Return True
+               End Function
+    End Function
+
+    ''' <summary>Runs the command, pumping messages so that modeless forms get their answers too.</summary>
+    Public Sub WaitUntilAnswered(Optional ByVal Seconds As Integer = 10)
+        Dim Deadline = DateTime.Now.AddSeconds(Seconds)
+        While Answers.Count > 0 AndAlso DateTime.Now < Deadline
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+    End Sub
+
+    Public ReadOnly Property AllAnswered As Boolean
+        Get
+            Return Answers.Count = 0
+        End Get
+    End Property
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ticker.Stop()
+        Ticker.Dispose()
+    End Sub
+End Class
