@@ -46,11 +46,9 @@ Public Class AddInHost
         Environment.SetEnvironmentVariable("SystemDrive", Scratch)
         Registry.CurrentUser.DeleteSubKeyTree(RegPath, False)
         If WriteRegistry Then
+            Setup.Setup.WriteValues(RepoRoot())
             Using Key = Registry.CurrentUser.CreateSubKey(RegPath)
                 Key.SetValue("Settings", Settings, RegistryValueKind.DWord)
-                Key.SetValue("DefaultUCDBVer", 0, RegistryValueKind.DWord)
-                Key.SetValue("RuleSyntax", 1, RegistryValueKind.DWord)
-                Key.SetValue("xmlMarkup", IO.Path.Combine(RepoRoot(), "002_CyroNex", "resources", "CustomUI.xml"))
             End Using
         End If
         App.Version = Version

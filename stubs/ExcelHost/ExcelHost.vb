@@ -1,0 +1,283 @@
+' Stand-in for Excel as the host program of the add-in. It starts with one workbook (Book1,
+' Sheet1), creates CyroNex.Connect and drives it as Excel does: OnConnection, OnAddInsUpdate,
+' OnStartupComplete, then at version 12 and later the ribbon built from GetCustomUI's markup
+' with its callbacks called by name; at version 11 and older the command bars the add-in built.
+' The user's actions come as typed commands on standard input, each run on the UI thread while
+' a WinForms message loop keeps the add-in's dialogs and modeless forms working.
+Imports System.Threading
+Imports System.Xml
+Imports Microsoft.Office.Core
+Imports Excel = Microsoft.Office.Interop.Excel
+
+''' <summary>A ribbon control as the host hands it to the callbacks.</summary>
+Public Class HostControl
+    Implements IRibbonControl
+    Private ReadOnly ControlId As String
+
+    Public Sub New(ByVal Id As String)
+        ControlId = Id
+    End Sub
+
+    Public ReadOnly Property Id As String Implements IRibbonControl.Id
+        Get
+            Return ControlId
+        End Get
+    End Property
+End Class
+
+''' <summary>The ribbon built from the markup: controls, their callbacks and enabled states.</summary>
+Public Class HostRibbon
+    Implements IRibbonUI
+    Private ReadOnly AddIn As Object
+    Public ReadOnly Controls As New List(Of XmlElement)
+    Public ReadOnly Enabled As New Dictionary(Of String, Boolean)
+
+    Public Sub New(ByVal AddIn As Object, ByVal Markup As String)
+        Me.AddIn = AddIn
+        Dim Document As New XmlDocument()
+        Document.LoadXml(Markup)
+        For Each Element As XmlElement In Document.GetElementsByTagName("*")
+            If Element.HasAttribute("id") Then Controls.Add(Element)
+        Next
+        If Document.DocumentElement.HasAttribute("onLoad") Then
+            CallBack(Document.DocumentElement.GetAttribute("onLoad"), CType(Me, IRibbonUI))
+        End If
+        For Each Element In Controls.Where(Function(e) e.HasAttribute("getImage"))
+            CallBack(Element.GetAttribute("getImage"), New HostControl(Element.GetAttribute("id")))
+        Next
+        Invalidate()
+    End Sub
+
+    Public Function CallBack(ByVal Name As String, ByVal Argument As Object) As Object
+        Return AddIn.GetType().GetMethod(Name).Invoke(AddIn, New Object() {Argument})
+    End Function
+
+    ''' <summary>Asks every getEnabled callback again, as Excel does after Invalidate.</summary>
+    Public Sub Invalidate() Implements IRibbonUI.Invalidate
+        For Each Element In Controls
+            Enabled(Element.GetAttribute("id")) = Not Element.HasAttribute("getEnabled") OrElse
+                CBool(CallBack(Element.GetAttribute("getEnabled"), New HostControl(Element.GetAttribute("id"))))
+        Next
+    End Sub
+
+    Public Function Click(ByVal Id As String) As String
+        Dim Element = Controls.FirstOrDefault(Function(e) e.GetAttribute("id") = Id AndAlso e.HasAttribute("onAction"))
+        If Element Is Nothing Then Return "no ribbon control " & Id
+        If Not Enabled(Id) Then Return Id & " is disabled"
+        CallBack(Element.GetAttribute("onAction"), New HostControl(Id))
+        Return Nothing
+    End Function
+End Class
+
+Public Module ExcelHost
+    Private App As Excel.Application
+    Private AddIn As CyroNex.Connect
+    Private Ribbon As HostRibbon
+    Private Invoker As Control
+
+    Public Sub Main(ByVal Args As String())
+        Dim Version As String = "12.0"
+        Dim VersionAt = Array.IndexOf(Args, "--version")
+        If VersionAt >= 0 AndAlso VersionAt + 1 < Args.Length Then Version = Args(VersionAt + 1)
+        If Not Version.Contains(".") Then Version &= ".0"
+
+        Invoker = New Control()
+        Invoker.CreateControl()
+        Dim Handle = Invoker.Handle
+        App = New Excel.Application With {.Version = Version}
+        App.Workbooks.Add()
+        AddIn = New CyroNex.Connect()
+        AddIn.OnConnection(App, Extensibility.ext_ConnectMode.ext_cm_Startup, Nothing, Nothing)
+        AddIn.OnAddInsUpdate(Nothing)
+        AddIn.OnStartupComplete(Nothing)
+        If Double.Parse(Version, Globalization.CultureInfo.InvariantCulture) >= 12 Then
+            Dim Markup = AddIn.GetCustomUI("Microsoft.Excel.Workbook")
+            If Markup Is Nothing Then
+                Console.WriteLine("no ribbon markup")
+            Else
+                Ribbon = New HostRibbon(AddIn, Markup)
+            End If
+        End If
+        Console.WriteLine("Excel " & Version & " ready: " & App.ActiveWorkbook.Name & " " & App.ActiveSheet.Name)
+
+        Dim Reader As New Thread(
+            Sub()
+                Dim Line As String = Console.ReadLine()
+                While Line IsNot Nothing
+                    Dim Command = Line
+                    Dim Done As New ManualResetEvent(False)
+                    Invoker.BeginInvoke(New MethodInvoker(Sub()
+                                                              Done.Set()
+                                                              Run(Command)
+                                                          End Sub))
+                    Done.WaitOne()
+                    If Command.Trim() = "quit" Then Return
+                    Line = Console.ReadLine()
+                End While
+                Invoker.BeginInvoke(New MethodInvoker(Sub() Run("quit")))
+            End Sub)
+        Reader.IsBackground = True
+        Reader.Start()
+        Application.Run()
+    End Sub
+
+    ''' <summary>
+    ''' Runs one command. A command given while a dialog is open runs inside the dialog's own
+    ''' message loop, as a user's clicks would.
+    ''' </summary>
+    Private Sub Run(ByVal Line As String)
+        Dim Parts = Line.Trim().Split(New Char() {" "c}, 2)
+        Dim Argument = If(Parts.Length > 1, Parts(1).Trim(), "")
+        Try
+            Select Case Parts(0).ToLowerInvariant()
+                Case "" : Return
+                Case "sheet" : App.Worksheets(Argument).Activate()
+                Case "select" : App.ActiveSheet.Range(Argument).Select()
+                Case "set"
+                    Dim CellAndText = Argument.Split(New Char() {" "c}, 2)
+                    App.ActiveSheet.Range(CellAndText(0)).Value = If(CellAndText.Length > 1, CellAndText(1).Replace("\n", vbLf), "")
+                Case "click" : Click(Argument)
+                Case "buttons" : Buttons()
+                Case "show" : Show(Argument)
+                Case "open" : App.Workbooks.Open(Argument)
+                Case "save" : App.ActiveWorkbook.SaveAs(Argument)
+                Case "close" : App.ActiveWorkbook.Close()
+                Case "forms" : Forms()
+                Case "press" : Press(Argument)
+                Case "type" : TypeInto(Argument)
+                Case "quit"
+                    AddIn.OnBeginShutdown(Nothing)
+                    AddIn.OnDisconnection(Extensibility.ext_DisconnectMode.ext_dm_HostShutdown, Nothing)
+                    Console.WriteLine("command bars: " & String.Join(", ", App.CommandBars.Cast(Of CommandBar)().Select(Function(b) b.Name & " [" & String.Join(", ", b.Controls.Cast(Of CommandBarControl)().Select(Function(c) c.Caption)) & "]")))
+                    Application.Exit()
+                    Return
+                Case Else
+                    Console.WriteLine("unknown command: " & Parts(0))
+                    Return
+            End Select
+            Console.WriteLine("ok " & Line.Trim())
+        Catch ex As Exception
+            Console.WriteLine("error: " & If(ex.InnerException, ex).Message)
+        End Try
+    End Sub
+
+    Private Sub Click(ByVal Id As String)
+        If Ribbon IsNot Nothing Then
+            Dim Message = Ribbon.Click(Id)
+            If Message IsNot Nothing Then Console.WriteLine(Message)
+            Return
+        End If
+        Dim Control = BarControls().FirstOrDefault(Function(c) c.Caption = Id OrElse c.TooltipText = Id OrElse c.DescriptionText = Id OrElse (c.Caption IsNot Nothing AndAlso c.Caption.Replace("&", "") = Id))
+        If Control Is Nothing Then
+            Console.WriteLine("no control " & Id)
+        ElseIf Not Control.Enabled Then
+            Console.WriteLine(Id & " is disabled")
+        Else
+            Control.Execute()
+        End If
+    End Sub
+
+    ''' <summary>Every button of the add-in's toolbar and of its menu under the worksheet menu bar.</summary>
+    Private Function BarControls() As List(Of CommandBarControl)
+        Dim Result As New List(Of CommandBarControl)
+        Dim Walk As Action(Of CommandBarControls) = Nothing
+        Walk = Sub(Controls)
+                   For Each Control As CommandBarControl In Controls
+                       If TypeOf Control Is CommandBarPopup Then Walk(CType(Control, CommandBarPopup).Controls) Else Result.Add(Control)
+                   Next
+               End Sub
+        For Each Bar As CommandBar In App.CommandBars
+            Walk(Bar.Controls)
+        Next
+        Return Result
+    End Function
+
+    Private Sub Buttons()
+        If Ribbon IsNot Nothing Then
+            For Each Entry In Ribbon.Enabled.Where(Function(e) Ribbon.Controls.First(Function(c) c.GetAttribute("id") = e.Key).HasAttribute("getEnabled"))
+                Console.WriteLine("  " & Entry.Key & If(Entry.Value, " enabled", " disabled"))
+            Next
+        Else
+            For Each Bar As CommandBar In App.CommandBars
+                Console.WriteLine("  [" & Bar.Name & "]")
+            Next
+            For Each Control In BarControls()
+                Console.WriteLine("  " & If(Control.Caption, Control.TooltipText) & If(Control.Enabled, " enabled", " disabled"))
+            Next
+        End If
+    End Sub
+
+    ''' <summary>Values of the used range, row by row, as address=value.</summary>
+    Private Sub Show(ByVal SheetName As String)
+        If App.ActiveWorkbook Is Nothing Then
+            Console.WriteLine("no workbook")
+            Return
+        End If
+        Dim Sheet As Excel.Worksheet = If(SheetName = "", App.ActiveSheet, App.Worksheets(SheetName))
+        Dim Used = Sheet.UsedRange
+        Console.WriteLine("[" & App.ActiveWorkbook.Name & "] " & Sheet.Name & If(Sheet.Visible = Excel.XlSheetVisibility.xlSheetVisible, "", " (hidden)") &
+                          "; sheets: " & String.Join(", ", App.Worksheets.Cast(Of Excel.Worksheet)().Select(Function(s) s.Name)))
+        For Row As Integer = Used.Row To Used.Row + Used.Rows.Count - 1
+            Dim Cells As New List(Of String)
+            For Column As Integer = Used.Column To Used.Column + Used.Columns.Count - 1
+                Dim Cell As Excel.Range = Sheet.Cells(Row, Column)
+                If Cell.Value IsNot Nothing Then Cells.Add(Cell.Address().Replace("$", "") & "=" & CStr(Cell.Value).Replace(vbLf, "\n") & If(CBool(Cell.Font.Bold), "*", ""))
+            Next
+            If Cells.Count > 0 Then Console.WriteLine("  " & String.Join("  ", Cells))
+        Next
+    End Sub
+
+    Private Function TopForm() As Form
+        Return Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible)
+    End Function
+
+    Private Function AllControls(ByVal Parent As Control) As IEnumerable(Of Control)
+        Return Parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
+
+    ''' <summary>The open windows, and the controls of the top one.</summary>
+    Private Sub Forms()
+        For Each Form As Form In Application.OpenForms
+            If Form.Visible Then Console.WriteLine("  form " & Form.Name & ": " & Form.Text)
+        Next
+        Dim Top = TopForm()
+        If Top Is Nothing Then Return
+        For Each Control In AllControls(Top).Where(Function(c) c.Visible)
+            Dim Items = ""
+            If TypeOf Control Is ListControl Then
+                Dim List As IEnumerable = CType(Control, Object).Items
+                Items = " {" & String.Join("; ", List.Cast(Of Object)().Select(Function(i) i.ToString())) & "}"
+            End If
+            Console.WriteLine("    " & Control.GetType().Name & " " & Control.Name & ": " & Control.Text.Replace(vbCr, "").Replace(vbLf, "\n") & Items)
+        Next
+    End Sub
+
+    ''' <summary>Clicks the button of the top window whose caption or name is Caption.</summary>
+    Private Sub Press(ByVal Caption As String)
+        Dim Top = TopForm()
+        Dim Button = If(Top Is Nothing, Nothing, AllControls(Top).OfType(Of ButtonBase)().FirstOrDefault(Function(b) String.Equals(b.Text.Replace("&", ""), Caption, StringComparison.OrdinalIgnoreCase) OrElse b.Name = Caption))
+        If Button Is Nothing Then Throw New ArgumentException("no button " & Caption)
+        If TypeOf Button Is CheckBox Then
+            CType(Button, CheckBox).Checked = Not CType(Button, CheckBox).Checked
+        ElseIf TypeOf Button Is RadioButton Then
+            CType(Button, RadioButton).Checked = True
+        Else
+            CType(Button, Button).PerformClick()
+        End If
+    End Sub
+
+    ''' <summary>"type NAME TEXT": sets the text of a box, or picks the item of a list, in the top window.</summary>
+    Private Sub TypeInto(ByVal Argument As String)
+        Dim NameAndText = Argument.Split(New Char() {" "c}, 2)
+        Dim Text = If(NameAndText.Length > 1, NameAndText(1), "")
+        Dim Top = TopForm()
+        Dim Target = If(Top Is Nothing, Nothing, AllControls(Top).FirstOrDefault(Function(c) c.Name = NameAndText(0)))
+        If Target Is Nothing Then Throw New ArgumentException("no control " & NameAndText(0))
+        If TypeOf Target Is ListBox Then
+            Dim List = CType(Target, ListBox)
+            List.SelectedIndex = List.Items.IndexOf(List.Items.Cast(Of Object)().First(Function(i) i.ToString() = Text))
+        Else
+            Target.Text = Text
+        End If
+    End Sub
+End Module
