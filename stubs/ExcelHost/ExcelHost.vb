@@ -84,22 +84,6 @@ Public Module ExcelHost
         Invoker = New Control()
         Invoker.CreateControl()
         Dim Handle = Invoker.Handle
-        App = New Excel.Application With {.Version = Version}
-        App.Workbooks.Add()
-        AddIn = New CyroNex.Connect()
-        AddIn.OnConnection(App, Extensibility.ext_ConnectMode.ext_cm_Startup, Nothing, Nothing)
-        AddIn.OnAddInsUpdate(Nothing)
-        AddIn.OnStartupComplete(Nothing)
-        If Double.Parse(Version, Globalization.CultureInfo.InvariantCulture) >= 12 Then
-            Dim Markup = AddIn.GetCustomUI("Microsoft.Excel.Workbook")
-            If Markup Is Nothing Then
-                Console.WriteLine("no ribbon markup")
-            Else
-                Ribbon = New HostRibbon(AddIn, Markup)
-            End If
-        End If
-        Console.WriteLine("Excel " & Version & " ready: " & App.ActiveWorkbook.Name & " " & App.ActiveSheet.Name)
-
         Dim Reader As New Thread(
             Sub()
                 Dim Line As String = Console.ReadLine()
@@ -118,6 +102,22 @@ Public Module ExcelHost
             End Sub)
         Reader.IsBackground = True
         Reader.Start()
+        App = New Excel.Application With {.Version = Version}
+        App.Workbooks.Add()
+        AddIn = New CyroNex.Connect()
+        AddIn.OnConnection(App, Extensibility.ext_ConnectMode.ext_cm_Startup, Nothing, Nothing)
+        AddIn.OnAddInsUpdate(Nothing)
+        AddIn.OnStartupComplete(Nothing)
+        If Double.Parse(Version, Globalization.CultureInfo.InvariantCulture) >= 12 Then
+            Dim Markup = AddIn.GetCustomUI("Microsoft.Excel.Workbook")
+            If Markup Is Nothing Then
+                Console.WriteLine("no ribbon markup")
+            Else
+                Ribbon = New HostRibbon(AddIn, Markup)
+            End If
+        End If
+        Console.WriteLine("Excel " & Version & " ready: " & App.ActiveWorkbook.Name & " " & App.ActiveSheet.Name)
+
         Application.Run()
     End Sub
 
@@ -242,13 +242,15 @@ Public Module ExcelHost
         Next
         Dim Top = TopForm()
         If Top Is Nothing Then Return
+        Dim Number As Integer = 0
         For Each Control In AllControls(Top).Where(Function(c) c.Visible)
+            Number += 1
             Dim Items = ""
             If TypeOf Control Is ListControl Then
                 Dim List As IEnumerable = CType(Control, Object).Items
                 Items = " {" & String.Join("; ", List.Cast(Of Object)().Select(Function(i) i.ToString())) & "}"
             End If
-            Console.WriteLine("    " & Control.GetType().Name & " " & Control.Name & ": " & Control.Text.Replace(vbCr, "").Replace(vbLf, "\n") & Items)
+            Console.WriteLine("    #" & Number & " " & Control.GetType().Name & " " & Control.Name & ": " & Control.Text.Replace(vbCr, "").Replace(vbLf, "\n") & Items)
         Next
     End Sub
 
@@ -266,12 +268,13 @@ Public Module ExcelHost
         End If
     End Sub
 
-    ''' <summary>"type NAME TEXT": sets the text of a box, or picks the item of a list, in the top window.</summary>
+    ''' <summary>"type NAME TEXT" or "type #N TEXT" (N as "forms" numbers them): sets the text of a box, or picks the item of a list, in the top window.</summary>
     Private Sub TypeInto(ByVal Argument As String)
         Dim NameAndText = Argument.Split(New Char() {" "c}, 2)
         Dim Text = If(NameAndText.Length > 1, NameAndText(1), "")
         Dim Top = TopForm()
-        Dim Target = If(Top Is Nothing, Nothing, AllControls(Top).FirstOrDefault(Function(c) c.Name = NameAndText(0)))
+        Dim Visible = If(Top Is Nothing, New List(Of Control), AllControls(Top).Where(Function(c) c.Visible).ToList())
+        Dim Target = Visible.FirstOrDefault(Function(c) c.Name = NameAndText(0) OrElse "#" & (Visible.IndexOf(c) + 1) = NameAndText(0))
         If Target Is Nothing Then Throw New ArgumentException("no control " & NameAndText(0))
         If TypeOf Target Is ListBox Then
             Dim List = CType(Target, ListBox)

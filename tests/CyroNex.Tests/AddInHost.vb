@@ -44,7 +44,11 @@ Public Class AddInHost
         Scratch = IO.Path.Combine(IO.Path.GetTempPath(), "cyronex-test-" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(Scratch)
         Environment.SetEnvironmentVariable("SystemDrive", Scratch)
+        If Not Environment.GetEnvironmentVariable("PATH").Contains("notepad") Then
+            Environment.SetEnvironmentVariable("PATH", IO.Path.Combine(RepoRoot(), "stubs", "notepad") & IO.Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
+        End If
         Registry.CurrentUser.DeleteSubKeyTree(RegPath, False)
+        ForgetOpenedKeys()
         If WriteRegistry Then
             Setup.Setup.WriteValues(RepoRoot())
             Using Key = Registry.CurrentUser.CreateSubKey(RegPath)
@@ -57,6 +61,19 @@ Public Class AddInHost
         AddIn.OnAddInsUpdate(Nothing)
         AddIn.OnStartupComplete(Nothing)
         If CDbl(Version) >= 12 Then AddIn.RibbonOnLoad(Ribbon)
+    End Sub
+
+    ''' <summary>
+    ''' Mono's registry keeps each key a process has opened by its spelled path, and the add-in's
+    ''' path ends in a separator, so a deleted key would still open: its cache entry is dropped.
+    ''' </summary>
+    Private Shared Sub ForgetOpenedKeys()
+        Dim Handlers = Type.GetType("Microsoft.Win32.KeyHandler")?.GetField("dir_to_handler", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)?.GetValue(Nothing)
+        If Handlers Is Nothing Then Return
+        Dim Table = CType(Handlers, Hashtable)
+        For Each Spelled In Table.Keys.Cast(Of String)().Where(Function(d) d.ToLower().Contains("dalrefen")).ToList()
+            Table.Remove(Spelled)
+        Next
     End Sub
 
     Public Shared Function RepoRoot() As String
@@ -108,6 +125,10 @@ Public Class AddInHost
         Return String.Join(",", Values)
     End Function
 
+    Public Shared Function Sample(ByVal Name As String) As String
+        Return IO.Path.Combine(RepoRoot(), "tests", "CyroNex.Tests", "data", Name)
+    End Function
+
     Public Sub SelectRange(ByVal Address As String)
         App.ActiveSheet.Range(Address).Select()
     End Sub
@@ -126,7 +147,6 @@ Public Class AddInHost
         Next
         AddIn.OnBeginShutdown(Nothing)
         AddIn.OnDisconnection(Extensibility.ext_DisconnectMode.ext_dm_HostShutdown, Nothing)
-        Registry.CurrentUser.DeleteSubKeyTree(RegPath, False)
         Try
             IO.Directory.Delete(Scratch, True)
         Catch
