@@ -102,6 +102,16 @@ Public Module ExcelHost
             End Sub)
         Reader.IsBackground = True
         Reader.Start()
+        Dim Announced As New HashSet(Of Form)
+        Dim Watcher As New System.Windows.Forms.Timer() With {.Interval = 200}
+        AddHandler Watcher.Tick, Sub()
+                                     For Each Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso Announced.Add(f)).ToList()
+                                         Dim Message = Form.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                         Console.WriteLine("window: " & Form.Text & If(Message Is Nothing, "", " | " & CStr(Message.GetValue(Form)).Replace(vbCr, "").Replace(vbLf, " / ")))
+                                     Next
+                                     Announced.RemoveWhere(Function(f) Not f.Visible)
+                                 End Sub
+        Watcher.Start()
         App = New Excel.Application With {.Version = Version}
         App.Workbooks.Add()
         AddIn = New CyroNex.Connect()

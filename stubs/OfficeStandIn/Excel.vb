@@ -423,7 +423,26 @@ Namespace Microsoft.Office.Interop.Excel
         Friend ReadOnly StoredFormats As New Dictionary(Of String, Object)
         Friend Frozen As Boolean
         Friend SelectedRange As Range
-        Public Property Visible As XlSheetVisibility = XlSheetVisibility.xlSheetVisible
+        Private Visibility As XlSheetVisibility = XlSheetVisibility.xlSheetVisible
+
+        ''' <summary>Hiding the active sheet activates the next visible one, as in Excel.</summary>
+        Public Property Visible As XlSheetVisibility
+            Get
+                Return Visibility
+            End Get
+            Set(ByVal value As XlSheetVisibility)
+                Visibility = value
+                If value <> XlSheetVisibility.xlSheetVisible AndAlso Book.ActiveSheet Is Me Then ActivateNeighbour(Book.Sheets.List.IndexOf(Me))
+            End Set
+        End Property
+
+        Private Sub ActivateNeighbour(ByVal Index As Integer)
+            Dim Shown = Book.Sheets.List.Where(Function(s) s IsNot Me AndAlso s.Visible = XlSheetVisibility.xlSheetVisible).ToList()
+            If Shown.Count = 0 Then Return
+            Dim NextSheet = Shown.FirstOrDefault(Function(s) Book.Sheets.List.IndexOf(s) >= Index)
+            If NextSheet Is Nothing Then NextSheet = Shown.Last()
+            NextSheet.Activate()
+        End Sub
 
         Friend Sub New(ByVal Book As Workbook, ByVal Name As String)
             Me.Book = Book
@@ -527,13 +546,7 @@ Namespace Microsoft.Office.Interop.Excel
             End If
             Dim Index = Book.Sheets.List.IndexOf(Me)
             Book.Sheets.List.Remove(Me)
-            If Book.ActiveSheet Is Me Then
-                Dim Visible = Book.Sheets.List.Where(Function(s) s.Visible = XlSheetVisibility.xlSheetVisible).ToList()
-                Dim NextSheet = Visible.FirstOrDefault(Function(s) Book.Sheets.List.IndexOf(s) >= Index)
-                Book.ActiveSheet = Nothing
-                If NextSheet Is Nothing Then NextSheet = Visible.Last()
-                NextSheet.Activate()
-            End If
+            If Book.ActiveSheet Is Me Then ActivateNeighbour(Index)
         End Sub
 
         Friend Function ColumnWidth(ByVal Column As Integer) As Double
