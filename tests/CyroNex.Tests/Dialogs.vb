@@ -49,7 +49,7 @@ Public Class Dialogs
     ''' <summary>Presses the button whose caption (without the access-key ampersand) is Caption.</summary>
     Public Shared Function Press(ByVal Caption As String) As Func(Of Form, Boolean)
         Return Function(Form)
-                   Dim Button = AllControls(Form).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = Caption)
+                   Dim Button = AllControls(Form).OfType(Of Button)().FirstOrDefault(Function(b) String.Equals(b.Text.Replace("&", ""), Caption, StringComparison.OrdinalIgnoreCase))
                    If Button Is Nothing Then Return False
                    Button.PerformClick()
                    Return True

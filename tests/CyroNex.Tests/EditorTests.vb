@@ -1,15 +1,173 @@
+Imports CyroNex
+
 ''' <summary>The test-plan editing commands, started as the ribbon starts them.</summary>
 <Collection("AddIn")>
 Public Class EditorTests
+    Private Shared Function Rows(ByVal Host As AddInHost, ByVal ParamArray Numbers As Integer()) As String
+        Return String.Join(",", Numbers.Select(Function(r) Host.Cell(r, 2) & " " & Host.Cell(r, 3)))
+    End Function
+
+    <Fact>
+    Public Sub NewTestPlanMakesASheetWithTitlesSampleRowsAndFrozenPanes()
+        Using Host As New AddInHost(), Answers As New Dialogs(Dialogs.OnForm(Of CreateTPForm)(Sub(f)
+                                                                                                 Dialogs.Find(Of TextBox)(f, "TPNameTextBox").Text = "Alu"
+                                                                                                 Dialogs.Find(Of Button)(f, "OkButton").PerformClick()
+                                                                                             End Sub))
+            Host.Click("NewTPButton")
+            Assert.Equal("Alu", Host.App.ActiveSheet.Name)
+            Assert.Equal("Section,Title,Description,Link,Type,Weight,Goal", Host.Column(2, 3).Split(","c).First() & "," & String.Join(",", Enumerable.Range(3, 6).Select(Function(c) Host.Cell(3, c))))
+            Assert.True(CBool(Host.Sheet.Cells(3, 2).Font.Bold))
+            Assert.Equal("1,1.1,2", Host.Column(2))
+            Assert.True(Host.App.ActiveWindow.FreezePanes)
+            Assert.NotEqual(Host.Sheet.Cells(4, 2).Interior.Color, Host.Sheet.Cells(4, 3).Interior.Color)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NewTestPlanReplacesASheetOfThatNameOnlyWhenTheUserAgrees()
+        Dim Named = Dialogs.OnForm(Of CreateTPForm)(Sub(f)
+                                                        Dialogs.Find(Of TextBox)(f, "TPNameTextBox").Text = "Sheet1"
+                                                        Dialogs.Find(Of Button)(f, "OkButton").PerformClick()
+                                                    End Sub)
+        Using Host As New AddInHost(), Answers As New Dialogs(Named, Dialogs.Press("No"), Dialogs.Press("Cancel"), Named, Dialogs.Press("Yes"))
+            Host.Fill("A1", "keep")
+            Host.App.Sheets.Add()
+            Host.Click("NewTPButton")
+            Host.Click("NewTPButton")
+            Assert.Equal("keep", Host.Cell(1, 1, "Sheet1"))
+            Host.Click("NewTPButton")
+            Assert.Equal("Sheet1", Host.App.ActiveSheet.Name)
+            Assert.Null(Host.Cell(1, 1))
+            Assert.Equal("1,1.1,2", Host.Column(2))
+            Assert.True(Answers.AllAnswered)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub InsertSectionAddsARowAndRenumbersTheLaterSections()
         Using Host As New AddInHost(), Answers As New Dialogs()
             Host.Plan("Section|Title", "1|First", "'1.1|Sub", "2|Second")
             Host.SelectRange("B4")
             Host.Click("InsertSectionButton")
-            Assert.Equal("1,1.1,2,3", Host.Column(2))
-            Assert.Equal("First,Sub,New Section 2,Second", String.Join(",", {4, 5, 6, 7}.Select(Function(r) Host.Cell(r, 3))))
+            Assert.Equal("1 First,1.1 Sub,2 New Section 2,3 Second", Rows(Host, 4, 5, 6, 7))
             Assert.Empty(Answers.Seen)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ASelectionOutsideThePlanIsRefusedAndTheSheetKept()
+        Using Host As New AddInHost(), Answers As New Dialogs(Dialogs.Press("OK"))
+            Host.Plan("Section|Title", "1|First", "2|Second")
+            Host.SelectRange("B9")
+            Host.Click("InsertSectionButton")
+            Assert.Equal("1 First,2 Second, ", Rows(Host, 4, 5, 6))
+            Assert.StartsWith("Invalid Selection", Answers.Seen.Single())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InsertSubSectionAddsAChildAfterTheSelectedSectionsSubsections()
+        Using Host As New AddInHost(), Answers As New Dialogs()
+            Host.Plan("Section|Title", "1|First", "'1.1|Sub", "2|Second")
+            Host.SelectRange("B4")
+            Host.Click("InsertSubSectionButton")
+            Assert.Equal("1,1.1,1.2,2", Host.Column(2))
+            Assert.Empty(Answers.Seen)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeleteSectionsAsksAboutUnselectedSubsectionsAndRenumbers()
+        Using Host As New AddInHost(), Answers As New Dialogs(Dialogs.Press("Yes"), Dialogs.Press("No"))
+            Host.Plan("Section|Title", "1|First", "'1.1|Sub", "2|Second", "3|Third", "'3.1|Child")
+            Host.SelectRange("B4,B7")
+            Host.Click("DeleteSectionButton")
+            Assert.Equal("1 Second,2 Third,2.1 Child", Rows(Host, 4, 5, 6))
+            Assert.Equal(2, Answers.Seen.Where(Function(s) s.StartsWith("Subsections Deletion")).Count())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MoveSectionTakesItsSubsectionsAndTheFirstCannotGoUp()
+        Using Host As New AddInHost(), Answers As New Dialogs(Dialogs.Press("OK"))
+            Host.Plan("Section|Title", "1|First", "'1.1|Sub", "2|Second")
+            Host.SelectRange("B4")
+            Host.Click("SectionDownButton")
+            Assert.Equal("1 Second,2 First,2.1 Sub", Rows(Host, 4, 5, 6))
+            Host.SelectRange("B5")
+            Host.Click("SectionUpButton")
+            Assert.Equal("1 First,1.1 Sub,2 Second", Rows(Host, 4, 5, 6))
+            Host.SelectRange("B4")
+            Host.Click("SectionUpButton")
+            Assert.Equal("1 First,1.1 Sub,2 Second", Rows(Host, 4, 5, 6))
+            Assert.StartsWith("Invalid Section Movement", Answers.Seen.Single())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InsertUserColumnTakesItsNameFromTheDialog()
+        Using Host As New AddInHost(), Answers As New Dialogs(Dialogs.OnForm(Of NewColumnNameForm)(Sub(f)
+                                                                                                       Dialogs.Find(Of TextBox)(f, "ColumnNameTextBox").Text = "Owner"
+                                                                                                       Dialogs.Find(Of Button)(f, "OkButton").PerformClick()
+                                                                                                   End Sub))
+            Host.Plan("Section|Title|Link", "1|First|a", "2|Second|b")
+            Host.SelectRange("D4")
+            Host.Click("InsertUserColumnButton")
+            Assert.Equal("Link,Owner", Host.Cell(3, 4) & "," & Host.Cell(3, 5))
+            Assert.True(CBool(Host.Sheet.Cells(3, 5).Font.Bold))
+            Assert.Equal("a", Host.Cell(4, 4))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeleteUserColumnsRemovesTheSelectedColumns()
+        Using Host As New AddInHost(), Answers As New Dialogs()
+            Host.Plan("Section|Title|Owner|Notes|Link", "1|First|me|n|a")
+            Host.SelectRange("D:E")
+            Host.Click("DeleteUserColumnButton")
+            Assert.Equal("Section,Title,Link,", String.Join(",", Enumerable.Range(2, 4).Select(Function(c) Host.Cell(3, c))))
+            Assert.Equal("a", Host.Cell(4, 4))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AddTabContinuesThePlanOnANewSheetAndRecordsIt()
+        Using Host As New AddInHost(), Answers As New Dialogs(Dialogs.OnForm(Of NewTabForm)(Sub(f)
+                                                                                               Dialogs.Find(Of TextBox)(f, "TabNameTextBox").Text = "Part2"
+                                                                                               Dialogs.Find(Of Button)(f, "OkButton").PerformClick()
+                                                                                           End Sub))
+            Host.Plan("Section|Title", "1|First", "2|Second")
+            Host.SelectRange("B5")
+            Host.Click("AddTabButton")
+            Assert.Equal("Part2", Host.App.ActiveSheet.Name)
+            Assert.Equal("Section,Title", Host.Cell(3, 2) & "," & Host.Cell(3, 3))
+            Assert.Equal("3", Host.Column(2))
+            Assert.Equal("Part2,1,Sheet1", String.Join(",", {1, 2, 3}.Select(Function(c) Host.Cell(1, c, "_LINK_DETAILS"))))
+            Assert.Equal(Microsoft.Office.Interop.Excel.XlSheetVisibility.xlSheetVeryHidden, Host.App.Sheets("_LINK_DETAILS").Visible)
+
+            Host.App.Sheets("Sheet1").Activate()
+            Host.SelectRange("B4")
+            Host.Click("InsertSectionButton")
+            Assert.Equal("4", Host.Column(2, 4, "Part2"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FormatTestplanFormatsTheRangeTheModelessFormNames()
+        Using Host As New AddInHost()
+            Host.Plan("Section|Title|Weight", "1|First", "2|Second")
+            Host.Fill("B7", "3|Third")
+            Using Answers As New Dialogs(Dialogs.OnForm(Of FormatTPForm)(Sub(f)
+                                                                             Host.SelectRange("B7")
+                                                                             Dialogs.Find(Of Button)(f, "LastRowPickUpButton").PerformClick()
+                                                                             Dialogs.Find(Of Button)(f, "OkButton").PerformClick()
+                                                                         End Sub))
+                Host.Click("FormatTestplanButton")
+                Answers.WaitUntilAnswered()
+                Assert.True(Answers.AllAnswered)
+            End Using
+            Assert.Equal("1 First,2 Second,! ,3 Third", Rows(Host, 4, 5, 6, 7))
+            Assert.Equal("1", Host.Cell(7, 4))
         End Using
     End Sub
 End Class
