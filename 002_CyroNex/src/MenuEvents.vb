@@ -152,7 +152,7 @@ Module MenuEvents
             ' checking whether the dialog was cancelled.
             If (NewestVer <> DefaultUCDBVer) Then
                 DefaultUCDBVer = NewestVer
-                Dim RootKey As RegistryKey = OpenLocalMachineRegKey("SOFTWARE\DalrefenTestplanTrackingExcelAddIn\", True)
+                Dim RootKey As RegistryKey = OpenDalrefenAddInReg(True)
                 SetKeyValue(RootKey, "DefaultUCDBVer", DefaultUCDBVer, RegistryValueKind.DWord)
             End If
             If String.IsNullOrEmpty(UCDBFilePath) Then Exit Sub

@@ -64,8 +64,7 @@ Partial Friend Class ValidationReportForm
         End If
         ErrWarnDataGridView.Item("Number", RowNum).Value = ErrWarnNumber
         ErrWarnDataGridView.Item("Description", RowNum).Value = ErrWarnStruct.Msg
-        ' Column lookup by name ignores case, so "Sheetname" finds the SheetName column.
-        ErrWarnDataGridView.Item("Sheetname", RowNum).Value = ErrWarnStruct.SheetName
+        ErrWarnDataGridView.Item("SheetName", RowNum).Value = ErrWarnStruct.SheetName
         ErrWarnDataGridView.Item("Row", RowNum).Value = TestplanSupport.GetRowString(ErrWarnStruct.RowNumber)
         ErrWarnDataGridView.Item("Column", RowNum).Value = TestplanSupport.GetColumnString(ErrWarnStruct.ColumnNumber)
     End Sub
@@ -180,7 +179,7 @@ Partial Friend Class ValidationReportForm
             Dim CellValue As String
             Dim RowIndex As Integer = ErrWarnDataGridView.SelectedRows.Item(0).Index
 
-            Dim sheet As String = CStr(ErrWarnDataGridView.Item("Sheetname", RowIndex).Value)
+            Dim sheet As String = CStr(ErrWarnDataGridView.Item("SheetName", RowIndex).Value)
             CellValue = CStr(ErrWarnDataGridView.Item("Row", RowIndex).Value)
             CellRow = GetRowFormGrid(CellValue)
             CellValue = CStr(ErrWarnDataGridView.Item("Column", RowIndex).Value)

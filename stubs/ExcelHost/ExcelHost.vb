@@ -259,6 +259,10 @@ Public Module ExcelHost
             If TypeOf Control Is ListControl Then
                 Dim List As IEnumerable = CType(Control, Object).Items
                 Items = " {" & String.Join("; ", List.Cast(Of Object)().Select(Function(i) i.ToString())) & "}"
+            ElseIf TypeOf Control Is DataGridView Then
+                For Each Row As DataGridViewRow In CType(Control, DataGridView).Rows
+                    Items &= vbLf & "      " & String.Join(" | ", Row.Cells.Cast(Of DataGridViewCell)().Select(Function(c) CStr(If(c.Value, ""))))
+                Next
             End If
             Console.WriteLine("    #" & Number & " " & Control.GetType().Name & " " & Control.Name & ": " & Control.Text.Replace(vbCr, "").Replace(vbLf, "\n") & Items)
         Next

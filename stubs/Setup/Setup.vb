@@ -56,15 +56,17 @@ Public Module Setup
             Key.SetValue("DalrefenQImage", Path.Combine(Resources, "DalrefenQ.png"))
             Key.SetValue("DalrefenQIcon", Path.Combine(Resources, "DalrefenQ.ico"))
             Key.SetValue("ucdbData", Path.Combine(Tools, "ucdbData", "bin", "Debug", "net48", "ucdbData.exe"))
-            Key.SetValue("SupportedVer", "10.4")
-            Key.SetValue("DefaultUCDBVer", 1, RegistryValueKind.DWord)
+            Key.SetValue("SupportedVer", "10.2b,10.4")
+            Key.SetValue("DefaultUCDBVer", 2, RegistryValueKind.DWord)
             Key.SetValue("Settings", 31, RegistryValueKind.DWord)
             Key.SetValue("RuleSyntax", 1, RegistryValueKind.DWord)
             Key.SetValue("ChildXMLFilesPath", "")
             Key.SetValue("xml2ucdbIniFilePath", "")
             Key.SetValue("AddOptions", "")
             Using Versions = Key.CreateSubKey("xml2ucdb")
-                Versions.SetValue("10.4", Path.Combine(Tools, "xml2ucdb", "bin", "Debug", "net48"))
+                For Each Version In {"10.2b", "10.4"}
+                    Versions.SetValue(Version, Path.Combine(Tools, "xml2ucdb", "bin", "Debug", "net48"))
+                Next
             End Using
         End Using
     End Sub

@@ -96,7 +96,7 @@ Public Class AddInHost
         For R As Integer = 0 To Rows.Length - 1
             Dim Values = Rows(R).Split("|"c)
             For C As Integer = 0 To Values.Length - 1
-                App.ActiveSheet.Cells(Start.Row + R, Start.Column + C).Value = Values(C)
+                App.ActiveSheet.Cells(Start.Row + R, Start.Column + C).Value = Values(C).Replace("\n", vbLf)
             Next
         Next
     End Sub

@@ -7,35 +7,47 @@ Imports System.Windows.Forms
 ''' </summary>
 Public Class Dialogs
     Implements IDisposable
-    Private ReadOnly Answers As New Queue(Of Func(Of Form, Boolean))
+    Private ReadOnly Answers As New List(Of Func(Of Form, Boolean))
     Private ReadOnly Ticker As New Timer() With {.Interval = 50}
     Public ReadOnly Seen As New List(Of String)
-    Private ReadOnly Handled As New HashSet(Of Form)
+    ''' <summary>When each form was last answered: a form that stays open may be answered again later.</summary>
+    Private ReadOnly Handled As New Dictionary(Of Form, DateTime)
 
     Public Sub New(ByVal ParamArray Answer As Func(Of Form, Boolean)())
         For Each A In Answer
-            Answers.Enqueue(A)
+            Answers.Add(A)
         Next
         AddHandler Ticker.Tick, AddressOf Tick
         Ticker.Start()
     End Sub
 
+    ''' <summary>
+    ''' Each answer runs after the tick that found its form, and is taken off the queue before it
+    ''' acts, so that a dialog it opens in turn is answered by the next one.
+    ''' </summary>
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
         For Each Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If Not Form.Visible OrElse Handled.Contains(Form) Then Continue For
+            If Not Form.Visible OrElse (Handled.ContainsKey(Form) AndAlso DateTime.Now < Handled(Form).AddMilliseconds(500)) Then Continue For
+            Handled(Form) = DateTime.Now
             Dim Text = Form.Text & ": " & String.Join(" ", AllControls(Form).Where(Function(c) TypeOf c Is Label).Select(Function(c) c.Text))
-            If Answers.Count = 0 Then
-                Seen.Add("unanswered " & Text)
-                Handled.Add(Form)
-                Form.Close()
-                Continue For
-            End If
-            If Answers.Peek()(Form) Then
-                Seen.Add(Text)
-                Answers.Dequeue()
-                Handled.Add(Form)
-            End If
+            Form.BeginInvoke(New MethodInvoker(Sub() Answer(Form, Text)))
         Next
+    End Sub
+
+    Private Sub Answer(ByVal Form As Form, ByVal Text As String)
+        If Not Form.Visible Then Return
+        If Answers.Count = 0 Then
+            Seen.Add("unanswered " & Text)
+            Form.Close()
+            Return
+        End If
+        Dim Current = Answers(0)
+        Answers.RemoveAt(0)
+        Seen.Add(Text)
+        If Not Current(Form) Then
+            Seen.RemoveAt(Seen.Count - 1)
+            Answers.Insert(0, Current)
+        End If
     End Sub
 
     Public Shared Function AllControls(ByVal Parent As Control) As IEnumerable(Of Control)
@@ -53,6 +65,16 @@ Public Class Dialogs
                    If Button Is Nothing Then Return False
                    Button.PerformClick()
                    Return True
+               End Function
+    End Function
+
+    ''' <summary>Types a file name into an open or save dialog and confirms it.</summary>
+    Public Shared Function FileName(ByVal FilePath As String) As Func(Of Form, Boolean)
+        Return Function(Form)
+                   Dim Box = AllControls(Form).OfType(Of ComboBox)().FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                   If Box Is Nothing OrElse Not TypeOf Form Is Form OrElse TypeOf Form Is CyroNex.CustomizedForm Then Return False
+                   Box.Text = FilePath
+                   Return Press("Save")(Form) OrElse Press("Open")(Form)
                End Function
     End Function
 
