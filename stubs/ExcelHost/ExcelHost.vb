@@ -108,6 +108,7 @@ Public Module ExcelHost
                                      For Each Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso Announced.Add(f)).ToList()
                                          Dim Message = Form.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                                          Console.WriteLine("window: " & Form.Text & If(Message Is Nothing, "", " | " & CStr(Message.GetValue(Form)).Replace(vbCr, "").Replace(vbLf, " / ")))
+                                         Focus(Form)
                                      Next
                                      Announced.RemoveWhere(Function(f) Not f.Visible)
                                  End Sub
@@ -141,8 +142,12 @@ Public Module ExcelHost
         Try
             Select Case Parts(0).ToLowerInvariant()
                 Case "" : Return
-                Case "sheet" : App.Worksheets(Argument).Activate()
-                Case "select" : App.ActiveSheet.Range(Argument).Select()
+                Case "sheet"
+                    Focused = Nothing
+                    App.Worksheets(Argument).Activate()
+                Case "select"
+                    Focused = Nothing
+                    App.ActiveSheet.Range(Argument).Select()
                 Case "set"
                     Dim CellAndText = Argument.Split(New Char() {" "c}, 2)
                     App.ActiveSheet.Range(CellAndText(0)).Value = If(CellAndText.Length > 1, CellAndText(1).Replace("\n", vbLf), "")
@@ -237,8 +242,23 @@ Public Module ExcelHost
         Next
     End Sub
 
+    Private Focused As Form
+
+    ''' <summary>
+    ''' Gives a window the focus as a desktop's window manager would; Mono raises Activated only
+    ''' through one, and there is none on the display here.
+    ''' </summary>
+    Private Sub Focus(ByVal Form As Form)
+        If Form Is Nothing OrElse Form Is Focused Then Return
+        Focused = Form
+        GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Form, New Object() {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>The window the user works in: the newest visible one, which gets the focus.</summary>
     Private Function TopForm() As Form
-        Return Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible)
+        Dim Top = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible)
+        Focus(Top)
+        Return Top
     End Function
 
     Private Function AllControls(ByVal Parent As Control) As IEnumerable(Of Control)
@@ -259,6 +279,8 @@ Public Module ExcelHost
             If TypeOf Control Is ListControl Then
                 Dim List As IEnumerable = CType(Control, Object).Items
                 Items = " {" & String.Join("; ", List.Cast(Of Object)().Select(Function(i) i.ToString())) & "}"
+            ElseIf TypeOf Control Is StatusStrip Then
+                Items = " {" & String.Join("; ", CType(Control, StatusStrip).Items.Cast(Of ToolStripItem)().Select(Function(i) i.Text)) & "}"
             ElseIf TypeOf Control Is DataGridView Then
                 For Each Row As DataGridViewRow In CType(Control, DataGridView).Rows
                     Items &= vbLf & "      " & String.Join(" | ", Row.Cells.Cast(Of DataGridViewCell)().Select(Function(c) CStr(If(c.Value, ""))))
