@@ -29,7 +29,8 @@ Public Class Dialogs
         For Each Form In Application.OpenForms.Cast(Of Form)().ToList()
             If Not Form.Visible OrElse (Handled.ContainsKey(Form) AndAlso DateTime.Now < Handled(Form).AddMilliseconds(500)) Then Continue For
             Handled(Form) = DateTime.Now
-            Dim Text = Form.Text & ": " & String.Join(" ", AllControls(Form).Where(Function(c) TypeOf c Is Label).Select(Function(c) c.Text))
+            Dim Message = Form.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            Dim Text = Form.Text & ": " & If(Message IsNot Nothing, CStr(Message.GetValue(Form)), String.Join(" ", AllControls(Form).Where(Function(c) TypeOf c Is Label).Select(Function(c) c.Text)))
             Form.BeginInvoke(New MethodInvoker(Sub() Answer(Form, Text)))
         Next
     End Sub
@@ -41,6 +42,7 @@ Public Class Dialogs
             Form.Close()
             Return
         End If
+        Focus(Form)
         Dim Current = Answers(0)
         Answers.RemoveAt(0)
         Seen.Add(Text)
@@ -48,6 +50,21 @@ Public Class Dialogs
             Seen.RemoveAt(Seen.Count - 1)
             Answers.Insert(0, Current)
         End If
+    End Sub
+
+    ''' <summary>Raises Activated as a window manager would on giving the form the focus (there is none on Xvfb).</summary>
+    Public Shared Sub Focus(ByVal Form As Form)
+        GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Form, New Object() {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Pumps messages until the condition holds (a form's worker fills its lists meanwhile).</summary>
+    Public Shared Sub WaitFor(ByVal Condition As Func(Of Boolean))
+        Dim Deadline = DateTime.Now.AddSeconds(10)
+        While Not Condition() AndAlso DateTime.Now < Deadline
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+        Assert.True(Condition())
     End Sub
 
     Public Shared Function AllControls(ByVal Parent As Control) As IEnumerable(Of Control)

@@ -1,0 +1,139 @@
+Imports CyroNex
+
+''' <summary>Coverage annotation and UCDB links, started from the ribbon, on the sample UCDB.</summary>
+<Collection("AddIn")>
+Public Class CoverageLinkTests
+    Private Shared ReadOnly Sample As String = AddInHost.Sample("sample.ucdb")
+
+    Private Shared Sub Link(ByVal Host As AddInHost)
+        Using Answers As New Dialogs(Dialogs.FileName(Sample), Dialogs.Press("OK"))
+            Host.Click("CreateLinkButton")
+            Assert.Contains("Links extraction completed", Answers.Seen.Last())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AnnotateFillsCoverageAcrossTabsWithTotalsAndRemoveClearsIt()
+        Using Host As New AddInHost()
+            Host.Plan("Section|Title|Link|Type", "1|Arithmetic|top/alu/cg_ops|CoverGroup", "'1.1|Add|top/alu/cg_ops/cp_add\ntop/alu/cg_ops/cp_sub|CoverPoint", "'1.2|Carry|top/alu/a_carry|Assertion")
+            Host.App.Sheets.Add()
+            Host.App.ActiveSheet.Name = "Part2"
+            Host.Plan("Section|Title|Link|Type", "2|Control|top/ctrl/fsm_state|FSM")
+            TestplanSupport.AddTabEntry("Part2", 1, "Sheet1")
+            Host.App.Sheets("Sheet1").Activate()
+            For Run = 1 To 2
+                Using Answers As New Dialogs(Dialogs.FileName(Sample))
+                    Host.Click("AnnotateButton")
+                End Using
+            Next
+            Assert.Equal("Coverage,Objects", Host.Cell(4, 6) & "," & Host.Cell(4, 7))
+            Assert.Equal({"70 5", "70 5"}, {1, 2}.Select(Function(r) Host.Cell(r, 6) & " " & Host.Cell(r, 7)))
+            Assert.Equal({"81.25 4", "75 2", "100 1"}, {5, 6, 7}.Select(Function(r) Host.Cell(r, 6) & " " & Host.Cell(r, 7)))
+            Assert.Equal("25 1", Host.Cell(4, 6, "Part2") & " " & Host.Cell(4, 7, "Part2"))
+
+            Host.Click("RemoveButton")
+            Assert.Equal(" , ", Host.Cell(5, 6) & " " & Host.Cell(5, 7) & "," & Host.Cell(4, 6, "Part2") & " " & Host.Cell(4, 7, "Part2"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AFailedExtractionAndMissingColumnsAreReported()
+        Using Host As New AddInHost()
+            Dim Empty = IO.Path.Combine(Host.Scratch, "empty.ucdb")
+            IO.File.WriteAllText(Empty, "ucdb" & vbLf)
+            Host.Plan("Section|Title|Link|Type", "1|First||")
+            Using Answers As New Dialogs(Dialogs.FileName(Empty), Dialogs.Press("OK"), Dialogs.Press("OK"))
+                Host.Click("AnnotateButton")
+                Host.Click("RemoveButton")
+                Assert.Equal(3, Answers.Seen.Count)
+                Assert.Contains("no test plan", String.Join(" ", Answers.Seen))
+            End Using
+            Assert.Null(Host.Cell(3, 6))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CreateAndRemoveLinkKeepTheRecordsAndTheCache()
+        Using Host As New AddInHost()
+            Host.Plan("Section|Title|Link|Type", "1|First||")
+            Host.App.Sheets.Add()
+            Host.App.ActiveSheet.Name = "Other"
+            Host.Plan("Section|Title|Link|Type", "1|First||")
+            Link(Host)
+            Host.App.Sheets("Sheet1").Activate()
+            Link(Host)
+            Dim Details = Function(Row As Integer) String.Join("|", {4, 5}.Select(Function(c) Host.Cell(Row, c, "_LINK_DETAILS")))
+            Assert.Equal({"Other|" & Sample, "Sheet1|" & Sample}, {Details(1), Details(2)})
+            Dim Cache = Host.Cell(1, 6, "_LINK_DETAILS")
+            Assert.True(IO.File.Exists(IO.Path.Combine(Cache.Replace("\", "/"), "CoverPoint")))
+
+            Using Answers As New Dialogs(Dialogs.Press("No"))
+                Host.Click("CreateLinkButton")
+                Assert.StartsWith("Remove Link Connection", Answers.Seen.Single())
+            End Using
+            Host.App.Sheets("Other").Activate()
+            Using Answers As New Dialogs(Dialogs.Press("OK"), Dialogs.Press("OK"))
+                Host.Click("RemoveLinkButton")
+                Host.Click("RemoveLinkButton")
+                Assert.Equal(2, Answers.Seen.Count)
+            End Using
+            Assert.Equal({"Sheet1|" & Sample, "|"}, {Details(1), Details(2)})
+            Assert.False(IO.Directory.Exists(Cache.Replace("\", "/")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LinkEntryAddsValuesBinsRulesAndTestplanLinks()
+        Using Host As New AddInHost()
+            Host.Plan("Section|Title|Link|Type", "1|First||", "2|Second||", "3|Third||")
+            Link(Host)
+            Host.SelectRange("D4")
+            Host.Click("AddLinkButton")
+            Dim Form = Application.OpenForms.OfType(Of UCDBLinkForm)().Single()
+            Dialogs.Focus(Form)
+            Dim Types = Dialogs.Find(Of ListBox)(Form, "CoverageTypeListBox"), Values = Dialogs.Find(Of ListBox)(Form, "LinkValuesListBox")
+            Types.SelectedItem = "CoverPoint"
+            Dialogs.WaitFor(Function() Values.Items.Count = 2)
+            Values.SetSelected(0, True)
+            Values.SetSelected(1, True)
+            Dialogs.Find(Of Button)(Form, "AddButton").PerformClick()
+            Assert.Equal("cp_add" & vbLf & "cp_sub|CoverPoint", Host.Cell(4, 4) & "|" & Host.Cell(4, 5))
+            Assert.Equal("$D$5", Host.App.Selection.Address)
+
+            Dialogs.Find(Of CheckBox)(Form, "FullPathCheckBox").Checked = True
+            Dialogs.WaitFor(Function() Values.Items.Contains("top/alu/cg_ops/cp_sub"))
+            Values.SelectedItem = "top/alu/cg_ops/cp_sub"
+            Dialogs.Find(Of Button)(Form, "ShowBinsButton").PerformClick()
+            Dim Bins = Application.OpenForms.OfType(Of UCDBBinLinkForm)().Single()
+            Dialogs.Focus(Bins)
+            Dim BinValues = Dialogs.Find(Of ListBox)(Bins, "BinLinkValuesListBox")
+            Dialogs.WaitFor(Function() BinValues.Items.Count = 2)
+            BinValues.SelectedItem = "top/alu/cg_ops/cp_sub/sub_zero"
+            Dialogs.Find(Of Button)(Bins, "AddButton").PerformClick()
+            Assert.Equal("top/alu/cg_ops/cp_sub/sub_zero|Bin", Host.Cell(5, 4) & "|" & Host.Cell(5, 5))
+            Dialogs.Find(Of Button)(Bins, "DoneButton").PerformClick()
+
+            Host.SelectRange("D4")
+            Dialogs.Focus(Form)
+            Values.SelectedItem = "top/alu/cg_ops/cp_add"
+            Dialogs.Find(Of Button)(Form, "AddRuleButton").PerformClick()
+            Dim Rule = Application.OpenForms.OfType(Of UCDBRuleForm)().Single()
+            Dialogs.Focus(Rule)
+            Dialogs.Find(Of ComboBox)(Rule, "ComboBox2").Text = "goal"
+            Dialogs.Find(Of ComboBox)(Rule, "ComboBox4").Text = "50"
+            Dialogs.Find(Of Button)(Rule, "AddButton").PerformClick()
+            Dialogs.Find(Of Button)(Rule, "DoneButton").PerformClick()
+            Assert.Equal({"cp_add", "cp_sub", "OBJECT_ATTRIBUTE:goal:LT:50:top/alu/cg_ops/cp_add"}, Host.Cell(4, 4).Split(CChar(vbLf)))
+            Assert.Equal({"CoverPoint", "CoverPoint", "Rule"}, Host.Cell(4, 5).Split(CChar(vbLf)))
+
+            Host.SelectRange("D6")
+            Dialogs.Focus(Form)
+            Types.SelectedItem = "Testplan"
+            Dialogs.Find(Of ComboBox)(Form, "FormatComboBox").Text = "Excel"
+            Dialogs.Find(Of TextBox)(Form, "XMLFileTextBox").Text = "child.xml"
+            Dialogs.Find(Of Button)(Form, "AddButton").PerformClick()
+            Assert.Equal("-format Excel ""child.xml""|XML", Host.Cell(6, 4) & "|" & Host.Cell(6, 5))
+            Dialogs.Find(Of Button)(Form, "DoneButton").PerformClick()
+        End Using
+    End Sub
+End Class
