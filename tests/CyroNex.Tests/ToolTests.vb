@@ -26,6 +26,26 @@ Public Class ToolTests
     End Sub
 
     <Fact>
+    Public Sub Xml2ucdbOptionsFollowTheVersionAndTheSettings()
+        Using Host As New AddInHost()
+            Host.Plan("Section|Title|Notes", "1|First|x")
+            Host.Sheet.Cells(3, 4).Font.Bold = False
+            TestplanSupport.LocateTestPlan("Sheet1")
+            Dim Xml = IO.Path.Combine(Host.Scratch, "plan.xml"), Ucdb = IO.Path.Combine(Host.Scratch, "plan.ucdb")
+            ExportXML.ExportToXML(Xml, "Sheet1", True)
+            Dim Options = Function(Version As String, Settings As Integer) As String
+                              AddInGlobalVariables.Settings = Settings
+                              ExportUCDB.ExportToUCDB(Ucdb, AddInGlobalVariables.xml2ucdbPaths(0), Nothing, Xml, AddInGlobalVariables.TmpPath, Version, "Alu")
+                              Return IO.File.ReadAllLines(IO.Path.Combine(AddInGlobalVariables.TmpPath, "TestplanToUCDBlog.txt"))(0) & " " & IO.File.ReadAllLines(Ucdb)(1)
+                          End Function
+            Assert.Equal("xml2ucdb: options -noautonumber -datafields -tagseparators -root -sectiontags -datatags -verbose -cfgfilename -title -ucdbfilename title" & vbTab & "Testplan", Options("10.1a", 31))
+            Assert.Equal("xml2ucdb: options -noautonumber -datafields -tagseparators -root -sectiontags -datatags -verbose -createcovitem -suppressnoformatwarn -rowcomments -cfgfilename -title -ucdbfilename title" & vbTab & "Alu", Options("10.1e", 31 + 32 + 64))
+            Assert.DoesNotContain("-createcovitem", Options("9.5", 63))
+            Assert.Equal("fields" & vbTab & "Section" & vbTab & "Title" & vbTab & "-", IO.File.ReadAllLines(Ucdb)(2))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UcdbDataExtractsTheTestplanAndRefusesAUcdbWithout()
         Using Host As New AddInHost()
             Dim Output = IO.Path.Combine(Host.Scratch, "tp.txt")
