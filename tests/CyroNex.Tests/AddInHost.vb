@@ -2,22 +2,6 @@ Imports Microsoft.Office.Core
 Imports Microsoft.Win32
 Imports Excel = Microsoft.Office.Interop.Excel
 
-''' <summary>A ribbon control as Excel hands it to the callbacks.</summary>
-Public Class RibbonControl
-    Implements IRibbonControl
-    Private ReadOnly ControlId As String
-
-    Public Sub New(ByVal Id As String)
-        ControlId = Id
-    End Sub
-
-    Public ReadOnly Property Id As String Implements IRibbonControl.Id
-        Get
-            Return ControlId
-        End Get
-    End Property
-End Class
-
 ''' <summary>Counts Invalidate calls as Excel's ribbon would re-ask its callbacks.</summary>
 Public Class RibbonUI
     Implements IRibbonUI
@@ -134,11 +118,11 @@ Public Class AddInHost
     End Sub
 
     Public Sub Click(ByVal Id As String)
-        AddIn.TabEventsHandler(New RibbonControl(Id))
+        AddIn.TabEventsHandler(New ExcelHost.HostControl(Id))
     End Sub
 
     Public Function Enabled(ByVal Id As String) As Boolean
-        Return AddIn.GetTabItemEnabled(New RibbonControl(Id))
+        Return AddIn.GetTabItemEnabled(New ExcelHost.HostControl(Id))
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose

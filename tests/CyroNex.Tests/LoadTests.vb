@@ -15,7 +15,7 @@ Public Class LoadTests
             Dim Markup = Host.AddIn.GetCustomUI("Microsoft.Excel.Workbook")
             Assert.Contains("onLoad=""RibbonOnLoad""", Markup)
             Assert.Contains("id=""FormatTestplanButton""", Markup)
-            Assert.NotNull(Host.AddIn.GetTabItemImage(New RibbonControl("DalrefenVMMenu")))
+            Assert.NotNull(Host.AddIn.GetTabItemImage(New ExcelHost.HostControl("DalrefenVMMenu")))
         End Using
     End Sub
 
