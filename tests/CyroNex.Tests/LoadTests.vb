@@ -51,6 +51,21 @@ Public Class LoadTests
     End Sub
 
     <Fact>
+    Public Sub OpeningAWorkbookMovesAnOldLinkRecordToItsColumns()
+        Using Host As New AddInHost()
+            Dim Saved = IO.Path.Combine(Host.Scratch, "old.book")
+            Host.App.Sheets.Add()
+            Host.App.ActiveSheet.Name = "_LINK_DETAILS"
+            Host.Fill("A1", "Sheet1|C:\old.ucdb|C:\cache|1/1/2010")
+            Host.App.ActiveWorkbook.SaveAs(Saved)
+            Host.App.ActiveWorkbook.Close()
+            Host.App.Workbooks.Open(Saved)
+            Assert.Equal("|||Sheet1|C:\old.ucdb", String.Join("|", Enumerable.Range(1, 5).Select(Function(c) Host.Cell(1, c, "_LINK_DETAILS"))))
+            Assert.True(Host.Enabled("FormatTestplanButton"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CommandBarsAtVersion11FollowTheFlagsRunCommandsAndGoOnDisconnection()
         Using Host As New AddInHost(Version:="11.0")
             Dim Toolbar = Host.App.CommandBars("Dalrefen Toolbar")
