@@ -83,6 +83,26 @@ Public Class CoverageLinkTests
     End Sub
 
     <Fact>
+    Public Sub AddLinkToCellMergesLinksAndTypesChecksTheSelectionAndSkipsCommentRows()
+        Using Host As New AddInHost(), Answers As New Dialogs(Dialogs.Press("OK"), Dialogs.Press("OK"), Dialogs.Press("OK"))
+            Host.Plan("Section|Title|Link|Type", "1|First|a\nb|Branch", "!|note", "2|Second")
+            TestplanSupport.LocateTestPlan("Sheet1")
+            For Each Refused In {"D4:D5", "D3", "C4"}
+                Host.SelectRange(Refused)
+                GUISupport.AddLinkToCell("Sheet1", {"x"}, "FSM")
+            Next
+            Assert.Equal(3, Answers.Seen.Count)
+            Host.SelectRange("D4")
+            GUISupport.AddLinkToCell("Sheet1", {"c", ""}, "FSM")
+            Assert.Equal({"a", "b", "c"}, Host.Cell(4, 4).Split(CChar(vbLf)))
+            Assert.Equal({"Branch", "Branch", "FSM"}, Host.Cell(4, 5).Split(CChar(vbLf)))
+            Assert.Equal("$D$6", Host.App.Selection.Address)
+            GUISupport.AddLinkToCell("Sheet1", {"d", "e"}, "Toggle")
+            Assert.Equal("d" & vbLf & "e|Toggle", Host.Cell(6, 4) & "|" & Host.Cell(6, 5))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LinkEntryAddsValuesBinsRulesAndTestplanLinks()
         Using Host As New AddInHost()
             Host.Plan("Section|Title|Link|Type", "1|First||", "2|Second||", "3|Third||")
