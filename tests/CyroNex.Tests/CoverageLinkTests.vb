@@ -103,6 +103,29 @@ Public Class CoverageLinkTests
     End Sub
 
     <Fact>
+    Public Sub TheRuleFormBuildsRulesInBothSyntaxesFromTheLinkCache()
+        Using Host As New AddInHost()
+            Host.Plan("Section|Title|Link|Type", "1|First||", "2|Second||")
+            Link(Host)
+            For Each Syntax In {0, 1}
+                AddInGlobalVariables.RuleSyntax = Syntax
+                Host.SelectRange("D4")
+                Dim Rule As New UCDBRuleForm()
+                Rule.Show()
+                Dialogs.Focus(Rule)
+                Dialogs.Find(Of ComboBox)(Rule, "TypeComboBox").SelectedIndex = 0
+                For Each Box In Dialogs.AllControls(Rule).OfType(Of ComboBox)().Where(Function(b) b.Visible AndAlso b.Name <> "TypeComboBox" AndAlso b.Text = "")
+                    Box.Text = "1"
+                Next
+                Dialogs.Find(Of Button)(Rule, "AddButton").PerformClick()
+                Rule.Close()
+            Next
+            Assert.Equal({"OBJ_COVERED_BY_NUMTESTS:0:LT:1", "TEST_ATTRIBUTE:IN_NUM_TESTS:0:LT:seed:LT:1"}, Host.Cell(4, 4).Split(CChar(vbLf)))
+            Assert.Equal("Rule", Host.Cell(4, 5))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LinkEntryAddsValuesBinsRulesAndTestplanLinks()
         Using Host As New AddInHost()
             Host.Plan("Section|Title|Link|Type", "1|First||", "2|Second||", "3|Third||")
