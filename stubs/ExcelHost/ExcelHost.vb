@@ -82,8 +82,8 @@ Public Module ExcelHost
         If Not Version.Contains(".") Then Version &= ".0"
 
         Invoker = New Control()
-        Invoker.CreateControl()
-        Dim Handle = Invoker.Handle
+        ' Reading Handle creates the window that BeginInvoke posts to, on this thread.
+        Invoker.Handle.ToString()
         Dim Reader As New Thread(
             Sub()
                 Dim Line As String = Console.ReadLine()
@@ -106,8 +106,8 @@ Public Module ExcelHost
         Dim Watcher As New System.Windows.Forms.Timer() With {.Interval = 200}
         AddHandler Watcher.Tick, Sub()
                                      For Each Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso Announced.Add(f)).ToList()
-                                         Dim Message = Form.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                                         Console.WriteLine("window: " & Form.Text & If(Message Is Nothing, "", " | " & CStr(Message.GetValue(Form)).Replace(vbCr, "").Replace(vbLf, " / ")))
+                                         Dim Message = MessageText(Form)
+                                         Console.WriteLine("window: " & Form.Text & If(Message Is Nothing, "", " | " & Message.Replace(vbCr, "").Replace(vbLf, " / ")))
                                          Focus(Form)
                                      Next
                                      Announced.RemoveWhere(Function(f) Not f.Visible)
@@ -182,7 +182,7 @@ Public Module ExcelHost
             If Message IsNot Nothing Then Console.WriteLine(Message)
             Return
         End If
-        Dim Control = BarControls().FirstOrDefault(Function(c) c.Caption = Id OrElse c.TooltipText = Id OrElse c.DescriptionText = Id OrElse (c.Caption IsNot Nothing AndAlso c.Caption.Replace("&", "") = Id))
+        Dim Control = BarControls().FirstOrDefault(Function(c) If(c.Caption, "").Replace("&", "") = Id OrElse c.TooltipText = Id OrElse c.DescriptionText = Id)
         If Control Is Nothing Then
             Console.WriteLine("no control " & Id)
         ElseIf Not Control.Enabled Then
@@ -251,8 +251,18 @@ Public Module ExcelHost
     Private Sub Focus(ByVal Form As Form)
         If Form Is Nothing OrElse Form Is Focused Then Return
         Focused = Form
+        RaiseActivated(Form)
+    End Sub
+
+    Public Sub RaiseActivated(ByVal Form As Form)
         GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Form, New Object() {EventArgs.Empty})
     End Sub
+
+    ''' <summary>The text of a message box (Mono keeps it in a field); Nothing for other windows.</summary>
+    Public Function MessageText(ByVal Form As Form) As String
+        Dim Field = Form.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Return If(Field Is Nothing, Nothing, CStr(Field.GetValue(Form)))
+    End Function
 
     ''' <summary>The window the user works in: the newest visible one, which gets the focus.</summary>
     Private Function TopForm() As Form

@@ -179,7 +179,6 @@ Namespace Microsoft.Office.Interop.Excel
     End Class
 
     Public Class Workbooks
-        Implements IEnumerable
         Private ReadOnly App As Application
         Friend ReadOnly Books As New List(Of Workbook)
         Private Counter As Integer
@@ -191,13 +190,6 @@ Namespace Microsoft.Office.Interop.Excel
         Public ReadOnly Property Count As Integer
             Get
                 Return Books.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal Index As Object) As Workbook
-            Get
-                If TypeOf Index Is String Then Return Books.First(Function(b) String.Equals(b.Name, CStr(Index), StringComparison.OrdinalIgnoreCase))
-                Return Books(CInt(Index) - 1)
             End Get
         End Property
 
@@ -232,10 +224,6 @@ Namespace Microsoft.Office.Interop.Excel
                 If Books.Count > 0 Then Books(Books.Count - 1).Activate()
             End If
         End Sub
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return Books.ToList().GetEnumerator()
-        End Function
     End Class
 
     Public Class Workbook
@@ -252,12 +240,6 @@ Namespace Microsoft.Office.Interop.Excel
             Me.FullName = Name
             Sheets = New Sheets(Me)
         End Sub
-
-        Public ReadOnly Property Worksheets As Sheets
-            Get
-                Return Sheets
-            End Get
-        End Property
 
         Public ReadOnly Property Path As String
             Get
@@ -485,12 +467,6 @@ Namespace Microsoft.Office.Interop.Excel
             End Set
         End Property
 
-        Public ReadOnly Property Parent As Workbook
-            Get
-                Return Book
-            End Get
-        End Property
-
         Public ReadOnly Property Cells As Range
             Get
                 Return New Range(Me, 1, 1, MaxRow, MaxColumn)
@@ -590,7 +566,6 @@ Namespace Microsoft.Office.Interop.Excel
     End Enum
 
     Public Class Range
-        Implements IEnumerable
         Friend ReadOnly Sheet As Worksheet
         ''' <summary>Each area as row1, column1, row2, column2.</summary>
         Friend ReadOnly Parts As List(Of Long())
@@ -693,12 +668,6 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
-        Public ReadOnly Property Worksheet As Worksheet
-            Get
-                Return Sheet
-            End Get
-        End Property
-
         Public ReadOnly Property EntireRow As Range
             Get
                 Return New Range(Sheet, Parts.Select(Function(p) New Long() {p(0), 1, p(2), Worksheet.MaxColumn}).ToList(), RangeMode.Rows)
@@ -720,12 +689,6 @@ Namespace Microsoft.Office.Interop.Excel
         Public ReadOnly Property Columns As Range
             Get
                 Return New Range(Sheet, Parts, RangeMode.Columns)
-            End Get
-        End Property
-
-        Public ReadOnly Property Cells As Range
-            Get
-                Return New Range(Sheet, Parts, RangeMode.Cells)
             End Get
         End Property
 
@@ -826,12 +789,6 @@ Namespace Microsoft.Office.Interop.Excel
             End Set
         End Property
 
-        Public ReadOnly Property Text As String
-            Get
-                Return If(Value Is Nothing, "", CStr(Value))
-            End Get
-        End Property
-
         Public ReadOnly Property Font As Font
             Get
                 Return New Font(Me)
@@ -860,29 +817,17 @@ Namespace Microsoft.Office.Interop.Excel
             End If
         End Sub
 
-        Public Property WrapText As Object
-            Get
-                Return StoredValue("WrapText")
-            End Get
+        Public WriteOnly Property WrapText As Object
             Set(ByVal value As Object)
                 SetFormat(Nothing, "WrapText", value)
             End Set
         End Property
 
-        Public Property VerticalAlignment As Object
-            Get
-                Return StoredValue("VerticalAlignment")
-            End Get
+        Public WriteOnly Property VerticalAlignment As Object
             Set(ByVal value As Object)
                 SetFormat(Nothing, "VerticalAlignment", value)
             End Set
         End Property
-
-        Friend Function StoredValue(ByVal Name As String) As Object
-            Dim Result As Object = Nothing
-            Sheet.StoredFormats.TryGetValue(Address() & "|" & Name, Result)
-            Return Result
-        End Function
 
         Public Property ColumnWidth As Object
             Get
@@ -986,18 +931,9 @@ Namespace Microsoft.Office.Interop.Excel
             App.OnSheetChange(Sheet, Target)
             Return True
         End Function
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Dim Items As New List(Of Range)
-            For Index As Integer = 1 To Count
-                Items.Add(Item(Index))
-            Next
-            Return Items.GetEnumerator()
-        End Function
     End Class
 
     Public Class Areas
-        Implements IEnumerable
         Private ReadOnly List As List(Of Range)
 
         Friend Sub New(ByVal List As List(Of Range))
@@ -1015,10 +951,6 @@ Namespace Microsoft.Office.Interop.Excel
                 Return List(Index - 1)
             End Get
         End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return List.GetEnumerator()
-        End Function
     End Class
 
     Public Class Font
@@ -1067,28 +999,19 @@ Namespace Microsoft.Office.Interop.Excel
             Me.Index = Index
         End Sub
 
-        Public Property LineStyle As Object
-            Get
-                Return Target.StoredValue("Border" & CInt(Index) & "LineStyle")
-            End Get
+        Public WriteOnly Property LineStyle As Object
             Set(ByVal value As Object)
                 Target.SetFormat(Nothing, "Border" & CInt(Index) & "LineStyle", value)
             End Set
         End Property
 
-        Public Property Weight As Object
-            Get
-                Return Target.StoredValue("Border" & CInt(Index) & "Weight")
-            End Get
+        Public WriteOnly Property Weight As Object
             Set(ByVal value As Object)
                 Target.SetFormat(Nothing, "Border" & CInt(Index) & "Weight", value)
             End Set
         End Property
 
-        Public Property ColorIndex As Object
-            Get
-                Return Target.StoredValue("Border" & CInt(Index) & "ColorIndex")
-            End Get
+        Public WriteOnly Property ColorIndex As Object
             Set(ByVal value As Object)
                 Target.SetFormat(Nothing, "Border" & CInt(Index) & "ColorIndex", value)
             End Set

@@ -65,12 +65,6 @@ Namespace Microsoft.Office.Core
             End Get
         End Property
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Bars.Count
-            End Get
-        End Property
-
         Public Function Add(Optional ByVal Name As Object = Nothing, Optional ByVal Position As Object = Nothing, Optional ByVal MenuBar As Object = Nothing, Optional ByVal Temporary As Object = Nothing) As CommandBar
             Dim Bar As New CommandBar(Me, CStr(Name))
             Bars.Add(Bar)

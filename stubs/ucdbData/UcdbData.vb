@@ -104,16 +104,16 @@ Public Module UcdbData
         Dim Count As Integer = 0
         For Each CoverageType In CoverageTypes
             Dim Items = Ucdb.Objects.Where(Function(o) o.Type.ToLower() = CoverageType.ToLower()).ToList()
-            Dim Lines As IEnumerable(Of String)
+            Dim Lines As List(Of String)
             If CoverageType = "Test" Then
-                Lines = Items.Select(Function(o) o.ShortName).Concat(Ucdb.Objects.SelectMany(Function(o) o.Tests)).Distinct()
+                Lines = Items.Select(Function(o) o.ShortName).Concat(Ucdb.Objects.SelectMany(Function(o) o.Tests)).Distinct().ToList()
             ElseIf CoverageType = "DU" OrElse CoverageType = "Instance" Then
-                Lines = Items.Select(Function(o) o.FullPath)
+                Lines = Items.Select(Function(o) o.FullPath).ToList()
             Else
-                Lines = Items.Select(Function(o) o.FullPath & RS & o.ShortName)
+                Lines = Items.Select(Function(o) o.FullPath & RS & o.ShortName).ToList()
             End If
             File.WriteAllLines(Path.Combine(Folder, CoverageType), Lines)
-            Count += Lines.Count()
+            Count += Lines.Count
         Next
         For Each TestItem In Ucdb.Objects.Where(Function(o) o.Type.ToLower() = "test")
             File.WriteAllLines(Path.Combine(Folder, "Test_" & TestItem.ShortName), TestItem.Bins.Select(Function(b) b.Key))

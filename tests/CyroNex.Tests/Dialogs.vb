@@ -29,8 +29,7 @@ Public Class Dialogs
         For Each Form In Application.OpenForms.Cast(Of Form)().ToList()
             If Not Form.Visible OrElse (Handled.ContainsKey(Form) AndAlso DateTime.Now < Handled(Form).AddMilliseconds(500)) Then Continue For
             Handled(Form) = DateTime.Now
-            Dim Message = Form.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-            Dim Text = Form.Text & ": " & If(Message IsNot Nothing, CStr(Message.GetValue(Form)), String.Join(" ", AllControls(Form).Where(Function(c) TypeOf c Is Label).Select(Function(c) c.Text)))
+            Dim Text = Form.Text & ": " & If(ExcelHost.ExcelHost.MessageText(Form), String.Join(" ", AllControls(Form).Where(Function(c) TypeOf c Is Label).Select(Function(c) c.Text)))
             Form.BeginInvoke(New MethodInvoker(Sub() Answer(Form, Text)))
         Next
     End Sub
@@ -54,7 +53,7 @@ Public Class Dialogs
 
     ''' <summary>Raises Activated as a window manager would on giving the form the focus (there is none on Xvfb).</summary>
     Public Shared Sub Focus(ByVal Form As Form)
-        GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Form, New Object() {EventArgs.Empty})
+        ExcelHost.ExcelHost.RaiseActivated(Form)
     End Sub
 
     ''' <summary>Pumps messages until the condition holds (a form's worker fills its lists meanwhile).</summary>
