@@ -144,6 +144,7 @@ Module EditorEvents
                 Exit Sub
             End If
             'delete selected TP rows
+            Array.Sort(RowsToDelete)
             DeleteSections(GetActiveSheetName(), RowsToDelete)
         Catch ex As Exception
             HandleException(ex, MsgErrorHandler.GetErrorMsg(MsgErrorHandler.ErrorMsgEnum.fatal_error, "section deletion"))

@@ -161,6 +161,7 @@ Module EditorSupport
         ' each following tab when level-1 numbers change.
         CurrentSectionNum = SheetName
         SectionNum = UpdatedSectionNumber
+        CurrentLevel = UpdatedSectionLevel
 
         ' ---------------- Main body implementation ---------------------------
         IsFirstSheet = True

@@ -204,9 +204,9 @@ Friend Class FormatTPForm
             'Check goal, weight column exist.
             For Col = AddInGlobalVariables.TPStartColumn To AddInGlobalVariables.TPLastColumn
                 ' Lower-casing makes header matching case-insensitive, so "Goal" matches "goal".
-                TestCellText = ExcelObjectsHandlers.GetCellValue(ActiveSheet, _
+                TestCellText = LCase(ExcelObjectsHandlers.GetCellValue(ActiveSheet, _
                                                                  AddInGlobalVariables.TPStartRow, _
-                                                                 Col).ToLower()
+                                                                 Col))
 
                 ' Do not set font bold for - cell since this is default setting for dash
                 If String.IsNullOrEmpty(TestCellText) = True Then

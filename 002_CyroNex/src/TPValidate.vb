@@ -345,7 +345,7 @@ Friend Module TPValidate
             SectionName = GetCellValue(SheetName, Row, SectionTitleStartClmn)
             CurrLevel = GetNumberLevels(SectionNumber)
 
-            SectionName = SectionName.Trim()
+            SectionName = Trim(SectionName)
             If String.IsNullOrEmpty(SectionName) Then
                 Log.ReportError(SheetName, "Section doesn't have a title.", Row, SectionTitleStartClmn)
             ElseIf SectionName.Contains("?") OrElse SectionName.Contains("*") Then

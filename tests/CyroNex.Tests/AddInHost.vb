@@ -125,12 +125,21 @@ Public Class AddInHost
         Return AddIn.GetTabItemEnabled(New ExcelHost.HostControl(Id))
     End Function
 
+    Private Disconnected As Boolean
+
+    ''' <summary>Shuts Excel down once, as it does: OnBeginShutdown, then OnDisconnection.</summary>
+    Public Sub Disconnect()
+        If Disconnected Then Return
+        Disconnected = True
+        AddIn.OnBeginShutdown(Nothing)
+        AddIn.OnDisconnection(Extensibility.ext_DisconnectMode.ext_dm_HostShutdown, Nothing)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each Form In Application.OpenForms.Cast(Of Form)().ToList()
             Form.Close()
         Next
-        AddIn.OnBeginShutdown(Nothing)
-        AddIn.OnDisconnection(Extensibility.ext_DisconnectMode.ext_dm_HostShutdown, Nothing)
+        Disconnect()
         Try
             IO.Directory.Delete(Scratch, True)
         Catch

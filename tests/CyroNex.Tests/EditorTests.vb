@@ -68,10 +68,10 @@ Public Class EditorTests
     <Fact>
     Public Sub InsertSubSectionAddsAChildAfterTheSelectedSectionsSubsections()
         Using Host As New AddInHost(), Answers As New Dialogs()
-            Host.Plan("Section|Title", "1|First", "'1.1|Sub", "2|Second")
+            Host.Plan("Section|Title", "1|First", "!|note", "'1.1|Sub", "2|Second")
             Host.SelectRange("B4")
             Host.Click("InsertSubSectionButton")
-            Assert.Equal("1,1.1,1.2,2", Host.Column(2))
+            Assert.Equal("1 First,1.1 New Section 1.1,! note,1.2 Sub,2 Second", Rows(Host, 4, 5, 6, 7, 8))
             Assert.Empty(Answers.Seen)
         End Using
     End Sub
@@ -80,7 +80,7 @@ Public Class EditorTests
     Public Sub DeleteSectionsAsksAboutUnselectedSubsectionsAndRenumbers()
         Using Host As New AddInHost(), Answers As New Dialogs(Dialogs.Press("Yes"), Dialogs.Press("No"))
             Host.Plan("Section|Title", "1|First", "'1.1|Sub", "2|Second", "3|Third", "'3.1|Child")
-            Host.SelectRange("B4,B7")
+            Host.SelectRange("B7,B4")
             Host.Click("DeleteSectionButton")
             Assert.Equal("1 Second,2 Third,2.1 Child", Rows(Host, 4, 5, 6))
             Assert.Equal(2, Answers.Seen.Where(Function(s) s.StartsWith("Subsections Deletion")).Count())
@@ -153,9 +153,22 @@ Public Class EditorTests
     End Sub
 
     <Fact>
+    Public Sub AddTabWithTheNameOfAnExistingSheetShowsTheError()
+        Using Host As New AddInHost(), Answers As New Dialogs(Dialogs.OnForm(Of NewTabForm)(Sub(f)
+                                                                                               Dialogs.Find(Of TextBox)(f, "TabNameTextBox").Text = "Sheet1"
+                                                                                               Dialogs.Find(Of Button)(f, "OkButton").PerformClick()
+                                                                                           End Sub), Dialogs.Press("OK"), Dialogs.Press("OK"))
+            Host.Plan("Section|Title", "1|First")
+            Host.SelectRange("B4")
+            Host.Click("AddTabButton")
+            Assert.StartsWith("Internal Error: Internal Error" & vbCrLf & "Cannot rename a sheet to Sheet1", Answers.Seen(1))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FormatTestplanFormatsTheRangeTheModelessFormNames()
         Using Host As New AddInHost()
-            Host.Plan("Section|Title|Weight", "1|First", "2|Second")
+            Host.Plan("Section|Title|Weight||Owner", "1|First", "2|Second")
             Host.Fill("B7", "3|Third")
             Using Answers As New Dialogs(Dialogs.OnForm(Of FormatTPForm)(Sub(f)
                                                                              Host.SelectRange("B7")
@@ -168,6 +181,7 @@ Public Class EditorTests
             End Using
             Assert.Equal("1 First,2 Second,! ,3 Third", Rows(Host, 4, 5, 6, 7))
             Assert.Equal("1", Host.Cell(7, 4))
+            Assert.Equal("-", Host.Cell(3, 5))
         End Using
     End Sub
 End Class

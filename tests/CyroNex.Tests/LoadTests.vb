@@ -81,7 +81,7 @@ Public Class LoadTests
             Insert.Execute()
             Assert.Equal("1,2,3", Host.Column(2))
 
-            Host.AddIn.OnDisconnection(Extensibility.ext_DisconnectMode.ext_dm_HostShutdown, Nothing)
+            Host.Disconnect()
             Assert.Null(Host.App.CommandBars("Dalrefen Toolbar"))
             Assert.Empty(Host.App.CommandBars("Worksheet Menu Bar").Controls.Cast(Of Object)())
         End Using

@@ -16,7 +16,7 @@ Public Class ValidationExportTests
     <Fact>
     Public Sub InteractiveValidationListsTheFaultsFiltersThemAndGoesToTheCell()
         Using Host As New AddInHost()
-            Host.Plan("Section|Title|Weight|Goal", "1|First|heavy|100", "2|Second|1|100", "2.x|Bad|1|100")
+            Host.Plan("Section|Title|Weight|Goal", "1|First|heavy|100", "2||1|100", "2.x|Bad|1|100")
             Dim Shown As New List(Of String)
             Using Answers As New Dialogs(Dialogs.OnForm(Of ValidationReportForm)(
                 Sub(f)
@@ -31,8 +31,8 @@ Public Class ValidationExportTests
                 Host.Click("ValidateButton")
                 Answers.WaitUntilAnswered()
             End Using
-            Assert.Equal({"Sheet1 4D;Sheet1 6B", "0"}, Shown)
-            Assert.Equal("$B$6", Host.App.Selection.Address)
+            Assert.Equal({"Sheet1 4D;Sheet1 5C;Sheet1 6B", "0"}, Shown)
+            Assert.Equal("$C$5", Host.App.Selection.Address)
         End Using
     End Sub
 
@@ -50,9 +50,10 @@ Public Class ValidationExportTests
     Public Sub NonInteractiveValidationSavesTheReport()
         Using Host As New AddInHost(Settings:=30)
             Dim Report = IO.Path.Combine(Host.Scratch, "report.txt")
-            Using Answers As New Dialogs(Dialogs.FileName(Report))
+            Using Answers As New Dialogs(Dialogs.FileName(Report), Dialogs.Press("OK"))
                 Host.Plan("Section|Title|Weight|Goal", "1|First|heavy|100")
                 Host.Click("ValidateButton")
+                Assert.StartsWith("Internal Error", Answers.Seen.Last())
             End Using
             Assert.Contains("Invalid Weight value", IO.File.ReadAllText(Report))
         End Using
