@@ -160,6 +160,8 @@ Public Module ExcelHost
                 Case "forms" : Forms()
                 Case "press" : Press(Argument)
                 Case "type" : TypeInto(Argument)
+                Case "closewindow" : TopForm().Close()
+                Case "dblclick" : DoubleClickRow(CInt(Argument))
                 Case "quit"
                     AddIn.OnBeginShutdown(Nothing)
                     AddIn.OnDisconnection(Extensibility.ext_DisconnectMode.ext_dm_HostShutdown, Nothing)
@@ -231,7 +233,8 @@ Public Module ExcelHost
         Dim Sheet As Excel.Worksheet = If(SheetName = "", App.ActiveSheet, App.Worksheets(SheetName))
         Dim Used = Sheet.UsedRange
         Console.WriteLine("[" & App.ActiveWorkbook.Name & "] " & Sheet.Name & If(Sheet.Visible = Excel.XlSheetVisibility.xlSheetVisible, "", " (hidden)") &
-                          "; sheets: " & String.Join(", ", App.Worksheets.Cast(Of Excel.Worksheet)().Select(Function(s) s.Name)))
+                          "; sheets: " & String.Join(", ", App.Worksheets.Cast(Of Excel.Worksheet)().Select(Function(s) s.Name)) &
+                          "; selection: " & App.ActiveSheet.Name & "!" & App.Selection.Address().Replace("$", ""))
         For Row As Integer = Used.Row To Used.Row + Used.Rows.Count - 1
             Dim Cells As New List(Of String)
             For Column As Integer = Used.Column To Used.Column + Used.Columns.Count - 1
@@ -291,8 +294,10 @@ Public Module ExcelHost
                 Items = " {" & String.Join("; ", List.Cast(Of Object)().Select(Function(i) i.ToString())) & "}"
             ElseIf TypeOf Control Is StatusStrip Then
                 Items = " {" & String.Join("; ", CType(Control, StatusStrip).Items.Cast(Of ToolStripItem)().Select(Function(i) i.Text)) & "}"
+            ElseIf TypeOf Control Is CheckBox OrElse TypeOf Control Is RadioButton Then
+                Items = If(CType(Control, Object).Checked, " [x]", " [ ]")
             ElseIf TypeOf Control Is DataGridView Then
-                For Each Row As DataGridViewRow In CType(Control, DataGridView).Rows
+                For Each Row As DataGridViewRow In CType(Control, DataGridView).Rows.Cast(Of DataGridViewRow)().Where(Function(r) r.Visible)
                     Items &= vbLf & "      " & String.Join(" | ", Row.Cells.Cast(Of DataGridViewCell)().Select(Function(c) CStr(If(c.Value, ""))))
                 Next
             End If
@@ -300,28 +305,44 @@ Public Module ExcelHost
         Next
     End Sub
 
-    ''' <summary>Clicks the button of the top window whose caption or name is Caption.</summary>
+    ''' <summary>Clicks the button of the top window whose caption is Caption, or any control (a label too) by name or #N.</summary>
     Private Sub Press(ByVal Caption As String)
         Dim Top = TopForm()
-        Dim Button = If(Top Is Nothing, Nothing, AllControls(Top).OfType(Of ButtonBase)().FirstOrDefault(Function(b) String.Equals(b.Text.Replace("&", ""), Caption, StringComparison.OrdinalIgnoreCase) OrElse b.Name = Caption))
-        If Button Is Nothing Then Throw New ArgumentException("no button " & Caption)
+        Dim Button As Control = If(Top Is Nothing, Nothing, AllControls(Top).OfType(Of ButtonBase)().FirstOrDefault(Function(b) String.Equals(b.Text.Replace("&", ""), Caption, StringComparison.OrdinalIgnoreCase)))
+        If Button Is Nothing Then Button = VisibleControl(Top, Caption)
         If TypeOf Button Is CheckBox Then
             CType(Button, CheckBox).Checked = Not CType(Button, CheckBox).Checked
         ElseIf TypeOf Button Is RadioButton Then
             CType(Button, RadioButton).Checked = True
-        Else
+        ElseIf TypeOf Button Is Button Then
             CType(Button, Button).PerformClick()
+        Else
+            GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Button, New Object() {EventArgs.Empty})
         End If
+    End Sub
+
+    ''' <summary>A visible control of the window by name, or by #N as "forms" numbers them.</summary>
+    Private Function VisibleControl(ByVal Top As Form, ByVal Name As String) As Control
+        Dim Visible = If(Top Is Nothing, New List(Of Control), AllControls(Top).Where(Function(c) c.Visible).ToList())
+        Dim Target = Visible.FirstOrDefault(Function(c) c.Name = Name OrElse "#" & (Visible.IndexOf(c) + 1) = Name)
+        If Target Is Nothing Then Throw New ArgumentException("no control " & Name)
+        Return Target
+    End Function
+
+    ''' <summary>Double-clicks row N (from 1, as "forms" lists them) of the top window's grid: the click selects it first.</summary>
+    Private Sub DoubleClickRow(ByVal Row As Integer)
+        Dim Grid = AllControls(TopForm()).OfType(Of DataGridView)().First()
+        Dim Target = Grid.Rows.Cast(Of DataGridViewRow)().Where(Function(r) r.Visible).ElementAt(Row - 1)
+        Grid.ClearSelection()
+        Target.Selected = True
+        GetType(DataGridView).GetMethod("OnCellDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Grid, New Object() {New DataGridViewCellEventArgs(0, Target.Index)})
     End Sub
 
     ''' <summary>"type NAME TEXT" or "type #N TEXT" (N as "forms" numbers them): sets the text of a box, or picks the item of a list, in the top window.</summary>
     Private Sub TypeInto(ByVal Argument As String)
         Dim NameAndText = Argument.Split(New Char() {" "c}, 2)
         Dim Text = If(NameAndText.Length > 1, NameAndText(1), "")
-        Dim Top = TopForm()
-        Dim Visible = If(Top Is Nothing, New List(Of Control), AllControls(Top).Where(Function(c) c.Visible).ToList())
-        Dim Target = Visible.FirstOrDefault(Function(c) c.Name = NameAndText(0) OrElse "#" & (Visible.IndexOf(c) + 1) = NameAndText(0))
-        If Target Is Nothing Then Throw New ArgumentException("no control " & NameAndText(0))
+        Dim Target = VisibleControl(TopForm(), NameAndText(0))
         If TypeOf Target Is ListBox Then
             Dim List = CType(Target, ListBox)
             List.SelectedIndex = List.Items.IndexOf(List.Items.Cast(Of Object)().First(Function(i) i.ToString() = Text))
