@@ -79,6 +79,8 @@ Imports System.Threading
         Dim searching As Boolean = False
         Try
             While True
+                ' Each pass runs on the form's own thread, where its controls are read and changed.
+                Invoke(New MethodInvoker(Sub()
 
                 'Threads Operations
                 If FullFilePath <> _LinkFilePath Then 'Update Links
@@ -160,6 +162,7 @@ Imports System.Threading
                         End If
                     End If
                 End If
+                End Sub))
             End While 'Thread Infinite Loop
         Finally
             ' Also runs when Abort ends the loop, so the link file is closed.
@@ -230,9 +233,6 @@ Imports System.Threading
             If Me.Visible Then
                 If _AddBinLinksThread Is Nothing Then
                     _AddBinLinksThread = New Thread(AddressOf RefreshBinLinksThread)
-                    ' The worker thread writes to the list boxes and status label directly, and
-                    ' this stops those calls from throwing.
-                    Control.CheckForIllegalCrossThreadCalls = False
                     _AddBinLinksThread.Start()
                     _AddBinLinksThread.IsBackground = True
                 End If

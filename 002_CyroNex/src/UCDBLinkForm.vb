@@ -84,6 +84,8 @@ Partial Friend Class UCDBLinkForm
 			Dim FullUpdateRequired As Boolean = Nothing
 			'Loop until form is closed
 			Do
+				' Each pass runs on the form's own thread, where its controls are read and changed.
+				Invoke(New MethodInvoker(Sub()
 				
 				'If coverage type has changed
 				'Load new link file into listbox
@@ -203,6 +205,7 @@ Partial Friend Class UCDBLinkForm
 						End If
 					End If
 				End If
+				End Sub))
 			Loop
 			
 		Finally
@@ -373,7 +376,6 @@ Partial Friend Class UCDBLinkForm
 			
 			StripStatusLabel.Text = ""
 			AddLinksThread = New System.Threading.Thread(AddressOf RefreshLinksThread)
-			System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = False
 			AddLinksThread.Start()
 			
 		Catch excp As Exception
@@ -524,7 +526,7 @@ Partial Friend Class UCDBLinkForm
 				UpdateStatusStripLabel(MsgErrorHandler.GetErrorMsg(MsgErrorHandler.ErrorMsgEnum.show_bins_ignored_can_not_locate_ucdb_file), True)
 			ElseIf LinkValuesListBox.SelectedItems.Count = 0 Then 'no item selected
 				UpdateStatusStripLabel(MsgErrorHandler.GetErrorMsg(MsgErrorHandler.ErrorMsgEnum.show_bins_ignored_no_scope_selected), True)
-			ElseIf CoverageTypeListBox.SelectedIndex = 7 AndAlso Not FullPathCheckBox.Checked Then
+			ElseIf CoverageTypeListBox.SelectedIndex <> 7 AndAlso Not FullPathCheckBox.Checked Then
 				UpdateStatusStripLabel(MsgErrorHandler.GetErrorMsg(MsgErrorHandler.ErrorMsgEnum.show_bins_ignored_full_path_must_be_selected), True)
 			Else
 				

@@ -430,7 +430,7 @@ Friend Class UCDBRuleForm
                     ComboBoxValues7 = Nothing
                 ElseIf TypeComboBox.SelectedIndex = 3 Then                    'RECR_COV_DU_REACHED_GOAL
                     Para1("DU Name")
-                    FillComboBoxFromFile(ComboBox1, UCDBLinkData.LinkDirectory + "\Du")
+                    FillComboBoxFromFile(ComboBox1, UCDBLinkData.LinkDirectory + "\DU")
                     ComboBoxValues1 = Nothing
                     If String.IsNullOrEmpty(DUName) = False Then
                         ComboBox1.Text = DUName
@@ -472,7 +472,7 @@ Friend Class UCDBRuleForm
                     ComboBoxValues7 = Nothing
                 ElseIf TypeComboBox.SelectedIndex = 5 Then                    'RECR_COV_DU
                     Para1("DU Name")
-                    FillComboBoxFromFile(ComboBox1, UCDBLinkData.LinkDirectory + "\Du")
+                    FillComboBoxFromFile(ComboBox1, UCDBLinkData.LinkDirectory + "\DU")
                     ComboBoxValues1 = Nothing
                     If String.IsNullOrEmpty(DUName) = False Then
                         ComboBox1.Text = DUName
@@ -605,7 +605,7 @@ Friend Class UCDBRuleForm
                     FillCovSpecialTypeComboBox(ComboBox3)
                     ComboBoxValues3 = CovSpecialType
                     Para4("DU Name")
-                    FillComboBoxFromFile(ComboBox4, UCDBLinkData.LinkDirectory + "\Du")
+                    FillComboBoxFromFile(ComboBox4, UCDBLinkData.LinkDirectory + "\DU")
                     ComboBoxValues4 = Nothing
                     If String.IsNullOrEmpty(DUName) = False Then
                         ComboBox4.Text = DUName
@@ -690,7 +690,7 @@ Friend Class UCDBRuleForm
             ElseIf TypeComboBox.SelectedIndex = 4 Then
                 If ComboBox2.SelectedIndex = 0 Then
                     ParaLabel4.Text = "DU Name"
-                    FillComboBoxFromFile(ComboBox4, UCDBLinkData.LinkDirectory + "\Du")
+                    FillComboBoxFromFile(ComboBox4, UCDBLinkData.LinkDirectory + "\DU")
                     ComboBoxValues4 = Nothing
                     If String.IsNullOrEmpty(DUName) = False Then
                         ComboBox4.Text = DUName
@@ -1005,6 +1005,9 @@ Friend Class UCDBRuleForm
                         ' This fill selects entry 0, which raises ComboBox1_SelectedIndexChanged
                         ' and reloads the attribute list as well.
                         FillComboBoxFromFile(ComboBox1, TestFile)
+                        If String.IsNullOrEmpty(TestName) = False Then
+                            ComboBox1.Text = TestName
+                        End If
                     End If
                 ElseIf RuleSyntax = 1 Then
                     If TypeComboBox.SelectedIndex = 0 Then
@@ -1013,6 +1016,9 @@ Friend Class UCDBRuleForm
                             FillComboBoxFromFile(ComboBox4, UCDBLinkData.LinkDirectory + "\AllTestAttr")
                         ElseIf ComboBox1.SelectedIndex = 1 Then
                             FillComboBoxFromFile(ComboBox2, TestFile)
+                            If String.IsNullOrEmpty(TestName) = False Then
+                                ComboBox2.Text = TestName
+                            End If
                             If String.IsNullOrEmpty(ComboBox2.Text) = False Then
                                 FillComboBoxFromFile(ComboBox3, UCDBLinkData.LinkDirectory + "\Test_" + ComboBox2.Text)
                             End If

@@ -96,7 +96,7 @@ Public Module UcdbData
 
     ''' <summary>
     ''' A file per coverage type: full path, RS, short name a line (tests, design units and
-    ''' instances by their one name); and for the rule dialog Test_NAME and AllTestAttr.
+    ''' instances by their one name); and for the rule dialog Test_NAME, AllTestAttr and GlobalAttr.
     ''' </summary>
     Private Function WriteLinks(ByVal Ucdb As UcdbFile, ByVal Folder As String) As String
         Folder = Folder.TrimEnd("\"c, "/"c)
@@ -119,6 +119,7 @@ Public Module UcdbData
             File.WriteAllLines(Path.Combine(Folder, "Test_" & TestItem.ShortName), TestItem.Bins.Select(Function(b) b.Key))
         Next
         File.WriteAllLines(Path.Combine(Folder, "AllTestAttr"), Ucdb.Objects.Where(Function(o) o.Type.ToLower() = "test").SelectMany(Function(o) o.Bins.Select(Function(b) b.Key)).Distinct())
+        File.WriteAllLines(Path.Combine(Folder, "GlobalAttr"), Ucdb.Attributes)
         Return "Links extraction completed successfully: " & Count & " links written to " & Folder
     End Function
 
@@ -132,7 +133,12 @@ Public Module UcdbData
             Select Case Words(0)
                 Case "getbinlinks"
                     Dim Scope = Words(2).Trim().Trim(""""c)
-                    For Each Item In Ucdb.Objects.Where(Function(o) o.FullPath = Scope OrElse o.FullPath.StartsWith(Scope & "/"))
+                    Dim Scopes = {Scope}
+                    If Words(1) = "-du" Then
+                        Dim Units = Ucdb.Objects.Where(Function(o) o.Type.ToLower() = "du" AndAlso o.FullPath = Scope).Select(Function(o) o.ShortName).ToList()
+                        Scopes = Ucdb.Objects.Where(Function(o) o.Type.ToLower() = "instance" AndAlso Units.Contains(o.ShortName)).Select(Function(o) o.FullPath).ToArray()
+                    End If
+                    For Each Item In Ucdb.Objects.Where(Function(o) Scopes.Any(Function(s) o.FullPath = s OrElse o.FullPath.StartsWith(s & "/")))
                         File.AppendAllLines(Path.Combine(Folder, Item.Type), Item.Bins.Select(Function(b) Item.FullPath & "/" & b.Key))
                         Written += Item.Bins.Count
                     Next

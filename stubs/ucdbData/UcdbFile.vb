@@ -11,6 +11,9 @@
 '       Condition, CoverGroup, CoverPoint, Cross, Directive, DU, Expression, FSM, Instance,
 '       Test, Toggle); COVERAGE in percent; BINS as name=count joined by ";" (for a Test
 '       object, its attributes as name=value); TESTS, the tests that hit it, joined by ";".
+'       An Instance object's SHORTNAME is the SHORTNAME of its design unit (DU object), and the
+'       design unit's objects are those whose FULLPATH lies under its instances.
+'   attribute  NAME  VALUE          a global attribute of the UCDB
 ' No simulator is here, so the object lines come from a file a user or test writes: append
 ' them to a UCDB that the xml2ucdb stand-in wrote.
 Imports System.Globalization
@@ -31,6 +34,7 @@ Public Class UcdbFile
     Public ReadOnly Fields As New List(Of String)
     Public ReadOnly Rows As New List(Of String())
     Public ReadOnly Objects As New List(Of CoverageObject)
+    Public ReadOnly Attributes As New List(Of String)
 
     Public Shared Function Read(ByVal FilePath As String) As UcdbFile
         Dim Lines = File.ReadAllLines(FilePath)
@@ -42,6 +46,7 @@ Public Class UcdbFile
                 Case "title" : Result.Title = Parts(1)
                 Case "fields" : Result.Fields.AddRange(Parts.Skip(1))
                 Case "row" : Result.Rows.Add(Parts.Skip(1).ToArray())
+                Case "attribute" : Result.Attributes.Add(Parts(1))
                 Case "object"
                     Dim Item As New CoverageObject With {.Type = Parts(1), .FullPath = Parts(2), .ShortName = Parts(3),
                         .Coverage = Double.Parse(Parts(4), CultureInfo.InvariantCulture)}

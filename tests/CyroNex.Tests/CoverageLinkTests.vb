@@ -179,4 +179,43 @@ Public Class CoverageLinkTests
             Dialogs.Find(Of Button)(Form, "DoneButton").PerformClick()
         End Using
     End Sub
+
+    <Fact>
+    Public Sub LinkEntryWorksOnTheFormsThreadRulesNameThePickedTestAndADesignUnitShowsItsBins()
+        Using Host As New AddInHost()
+            Host.Plan("Section|Title|Link|Type", "1|First||")
+            Link(Host)
+            Host.SelectRange("D4")
+            Host.Click("AddLinkButton")
+            Dim Form = Application.OpenForms.OfType(Of UCDBLinkForm)().Single()
+            Dialogs.Focus(Form)
+            Dim Types = Dialogs.Find(Of ListBox)(Form, "CoverageTypeListBox"), Values = Dialogs.Find(Of ListBox)(Form, "LinkValuesListBox")
+            Types.SelectedItem = "Test"
+            Threading.Thread.Sleep(500)
+            Assert.DoesNotContain("t_add", Values.Items.Cast(Of String)())
+            Dialogs.WaitFor(Function() Values.Items.Count = 2)
+            Values.SelectedItem = "t_rand"
+            Dialogs.Find(Of Button)(Form, "AddRuleButton").PerformClick()
+            Dim Rule = Application.OpenForms.OfType(Of UCDBRuleForm)().Single()
+            Dialogs.Focus(Rule)
+            Dialogs.Find(Of ComboBox)(Rule, "ComboBox5").Text = "passed"
+            Dialogs.Find(Of Button)(Rule, "AddButton").PerformClick()
+            Dialogs.Find(Of Button)(Rule, "DoneButton").PerformClick()
+            Assert.Equal("TEST_ATTRIBUTE:SPECIFIC_TESTS:t_rand:seed:LT:passed|Rule", Host.Cell(4, 4) & "|" & Host.Cell(4, 5))
+
+            Dialogs.Focus(Form)
+            Types.SelectedItem = "DU"
+            Dialogs.WaitFor(Function() Values.Items.Count = 1)
+            Values.SelectedItem = "work.alu"
+            Dialogs.Find(Of Button)(Form, "ShowBinsButton").PerformClick()
+            Dim Bins = Application.OpenForms.OfType(Of UCDBBinLinkForm)().Single()
+            Dialogs.Find(Of ListBox)(Bins, "BinTypeListBox").SelectedItem = "CoverPoint"
+            Dim BinValues = Dialogs.Find(Of ListBox)(Bins, "BinLinkValuesListBox")
+            Threading.Thread.Sleep(500)
+            Assert.DoesNotContain("top/alu/cg_ops/cp_add/add", BinValues.Items.Cast(Of String)())
+            Dialogs.WaitFor(Function() BinValues.Items.Count = 4)
+            Dialogs.Find(Of Button)(Bins, "DoneButton").PerformClick()
+            Dialogs.Find(Of Button)(Form, "DoneButton").PerformClick()
+        End Using
+    End Sub
 End Class
