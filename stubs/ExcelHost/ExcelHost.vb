@@ -310,6 +310,7 @@ Public Module ExcelHost
         Dim Top = TopForm()
         Dim Button As Control = If(Top Is Nothing, Nothing, AllControls(Top).OfType(Of ButtonBase)().FirstOrDefault(Function(b) String.Equals(b.Text.Replace("&", ""), Caption, StringComparison.OrdinalIgnoreCase)))
         If Button Is Nothing Then Button = VisibleControl(Top, Caption)
+        If Not Button.Enabled Then Throw New ArgumentException(Caption & " is disabled")
         If TypeOf Button Is CheckBox Then
             CType(Button, CheckBox).Checked = Not CType(Button, CheckBox).Checked
         ElseIf TypeOf Button Is RadioButton Then
