@@ -119,7 +119,7 @@ Public Module UcdbData
             File.WriteAllLines(Path.Combine(Folder, "Test_" & TestItem.ShortName), TestItem.Bins.Select(Function(b) b.Key))
         Next
         File.WriteAllLines(Path.Combine(Folder, "AllTestAttr"), Ucdb.Objects.Where(Function(o) o.Type.ToLower() = "test").SelectMany(Function(o) o.Bins.Select(Function(b) b.Key)).Distinct())
-        File.WriteAllLines(Path.Combine(Folder, "GlobalAttr"), Ucdb.Attributes)
+        File.WriteAllLines(Path.Combine(Folder, "GlobalAttr"), Ucdb.AttributeNames)
         Return "Links extraction completed successfully: " & Count & " links written to " & Folder
     End Function
 

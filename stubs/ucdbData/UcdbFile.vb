@@ -34,7 +34,7 @@ Public Class UcdbFile
     Public ReadOnly Fields As New List(Of String)
     Public ReadOnly Rows As New List(Of String())
     Public ReadOnly Objects As New List(Of CoverageObject)
-    Public ReadOnly Attributes As New List(Of String)
+    Public ReadOnly AttributeNames As New List(Of String)
 
     Public Shared Function Read(ByVal FilePath As String) As UcdbFile
         Dim Lines = File.ReadAllLines(FilePath)
@@ -46,7 +46,7 @@ Public Class UcdbFile
                 Case "title" : Result.Title = Parts(1)
                 Case "fields" : Result.Fields.AddRange(Parts.Skip(1))
                 Case "row" : Result.Rows.Add(Parts.Skip(1).ToArray())
-                Case "attribute" : Result.Attributes.Add(Parts(1))
+                Case "attribute" : Result.AttributeNames.Add(Parts(1))
                 Case "object"
                     Dim Item As New CoverageObject With {.Type = Parts(1), .FullPath = Parts(2), .ShortName = Parts(3),
                         .Coverage = Double.Parse(Parts(4), CultureInfo.InvariantCulture)}

@@ -5,6 +5,15 @@ Imports CyroNex
 Public Class CoverageLinkTests
     Private Shared ReadOnly Sample As String = AddInHost.Sample("sample.ucdb")
 
+    ''' <summary>Link Entry on D4, as the ribbon opens it, with the focus as a desktop gives it.</summary>
+    Private Shared Function OpenLinkEntry(ByVal Host As AddInHost) As UCDBLinkForm
+        Host.SelectRange("D4")
+        Host.Click("AddLinkButton")
+        Dim Form = Application.OpenForms.OfType(Of UCDBLinkForm)().Single()
+        Dialogs.Focus(Form)
+        Return Form
+    End Function
+
     Private Shared Sub Link(ByVal Host As AddInHost)
         Using Answers As New Dialogs(Dialogs.FileName(Sample), Dialogs.Press("OK"))
             Host.Click("CreateLinkButton")
@@ -130,10 +139,7 @@ Public Class CoverageLinkTests
         Using Host As New AddInHost()
             Host.Plan("Section|Title|Link|Type", "1|First||", "2|Second||", "3|Third||")
             Link(Host)
-            Host.SelectRange("D4")
-            Host.Click("AddLinkButton")
-            Dim Form = Application.OpenForms.OfType(Of UCDBLinkForm)().Single()
-            Dialogs.Focus(Form)
+            Dim Form = OpenLinkEntry(Host)
             Dim Types = Dialogs.Find(Of ListBox)(Form, "CoverageTypeListBox"), Values = Dialogs.Find(Of ListBox)(Form, "LinkValuesListBox")
             Types.SelectedItem = "CoverPoint"
             Dialogs.WaitFor(Function() Values.Items.Count = 2)
@@ -185,10 +191,7 @@ Public Class CoverageLinkTests
         Using Host As New AddInHost()
             Host.Plan("Section|Title|Link|Type", "1|First||")
             Link(Host)
-            Host.SelectRange("D4")
-            Host.Click("AddLinkButton")
-            Dim Form = Application.OpenForms.OfType(Of UCDBLinkForm)().Single()
-            Dialogs.Focus(Form)
+            Dim Form = OpenLinkEntry(Host)
             Dim Types = Dialogs.Find(Of ListBox)(Form, "CoverageTypeListBox"), Values = Dialogs.Find(Of ListBox)(Form, "LinkValuesListBox")
             Types.SelectedItem = "Test"
             Threading.Thread.Sleep(500)
