@@ -103,6 +103,14 @@ Public Class Dialogs
                End Function
     End Function
 
+    ''' <summary>Types Text into the named box of a form of the given type and presses its Ok button.</summary>
+    Public Shared Function Enter(Of T As Form)(ByVal BoxName As String, ByVal Text As String) As Func(Of Form, Boolean)
+        Return OnForm(Of T)(Sub(f)
+                                Find(Of TextBox)(f, BoxName).Text = Text
+                                Find(Of Button)(f, "OkButton").PerformClick()
+                            End Sub)
+    End Function
+
     ''' <summary>Runs the command, pumping messages so that modeless forms get their answers too.</summary>
     Public Sub WaitUntilAnswered(Optional ByVal Seconds As Integer = 10)
         Dim Deadline = DateTime.Now.AddSeconds(Seconds)

@@ -9,10 +9,7 @@ Public Class EditorTests
 
     <Fact>
     Public Sub NewTestPlanMakesASheetWithTitlesSampleRowsAndFrozenPanes()
-        Using Host As New AddInHost(), Answers As New Dialogs(Dialogs.OnForm(Of CreateTPForm)(Sub(f)
-                                                                                                 Dialogs.Find(Of TextBox)(f, "TPNameTextBox").Text = "Alu"
-                                                                                                 Dialogs.Find(Of Button)(f, "OkButton").PerformClick()
-                                                                                             End Sub))
+        Using Host As New AddInHost(), Answers As New Dialogs(Dialogs.Enter(Of CreateTPForm)("TPNameTextBox", "Alu"))
             Host.Click("NewTPButton")
             Assert.Equal("Alu", Host.App.ActiveSheet.Name)
             Assert.Equal("Section,Title,Description,Link,Type,Weight,Goal", Host.Column(2, 3).Split(","c).First() & "," & String.Join(",", Enumerable.Range(3, 6).Select(Function(c) Host.Cell(3, c))))
@@ -25,10 +22,7 @@ Public Class EditorTests
 
     <Fact>
     Public Sub NewTestPlanReplacesASheetOfThatNameOnlyWhenTheUserAgrees()
-        Dim Named = Dialogs.OnForm(Of CreateTPForm)(Sub(f)
-                                                        Dialogs.Find(Of TextBox)(f, "TPNameTextBox").Text = "Sheet1"
-                                                        Dialogs.Find(Of Button)(f, "OkButton").PerformClick()
-                                                    End Sub)
+        Dim Named = Dialogs.Enter(Of CreateTPForm)("TPNameTextBox", "Sheet1")
         Using Host As New AddInHost(), Answers As New Dialogs(Named, Dialogs.Press("No"), Dialogs.Press("Cancel"), Named, Dialogs.Press("Yes"))
             Host.Fill("A1", "keep")
             Host.App.Sheets.Add()
@@ -106,10 +100,7 @@ Public Class EditorTests
 
     <Fact>
     Public Sub InsertUserColumnTakesItsNameFromTheDialog()
-        Using Host As New AddInHost(), Answers As New Dialogs(Dialogs.OnForm(Of NewColumnNameForm)(Sub(f)
-                                                                                                       Dialogs.Find(Of TextBox)(f, "ColumnNameTextBox").Text = "Owner"
-                                                                                                       Dialogs.Find(Of Button)(f, "OkButton").PerformClick()
-                                                                                                   End Sub))
+        Using Host As New AddInHost(), Answers As New Dialogs(Dialogs.Enter(Of NewColumnNameForm)("ColumnNameTextBox", "Owner"))
             Host.Plan("Section|Title|Link", "1|First|a", "2|Second|b")
             Host.SelectRange("D4")
             Host.Click("InsertUserColumnButton")
@@ -132,10 +123,7 @@ Public Class EditorTests
 
     <Fact>
     Public Sub AddTabContinuesThePlanOnANewSheetAndRecordsIt()
-        Using Host As New AddInHost(), Answers As New Dialogs(Dialogs.OnForm(Of NewTabForm)(Sub(f)
-                                                                                               Dialogs.Find(Of TextBox)(f, "TabNameTextBox").Text = "Part2"
-                                                                                               Dialogs.Find(Of Button)(f, "OkButton").PerformClick()
-                                                                                           End Sub))
+        Using Host As New AddInHost(), Answers As New Dialogs(Dialogs.Enter(Of NewTabForm)("TabNameTextBox", "Part2"))
             Host.Plan("Section|Title", "1|First", "2|Second")
             Host.SelectRange("B5")
             Host.Click("AddTabButton")
@@ -154,10 +142,7 @@ Public Class EditorTests
 
     <Fact>
     Public Sub AddTabWithTheNameOfAnExistingSheetShowsTheError()
-        Using Host As New AddInHost(), Answers As New Dialogs(Dialogs.OnForm(Of NewTabForm)(Sub(f)
-                                                                                               Dialogs.Find(Of TextBox)(f, "TabNameTextBox").Text = "Sheet1"
-                                                                                               Dialogs.Find(Of Button)(f, "OkButton").PerformClick()
-                                                                                           End Sub), Dialogs.Press("OK"), Dialogs.Press("OK"))
+        Using Host As New AddInHost(), Answers As New Dialogs(Dialogs.Enter(Of NewTabForm)("TabNameTextBox", "Sheet1"), Dialogs.Press("OK"), Dialogs.Press("OK"))
             Host.Plan("Section|Title", "1|First")
             Host.SelectRange("B4")
             Host.Click("AddTabButton")
