@@ -13,6 +13,10 @@ Imports System.Threading
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
+        ' The window is made before Show: Mono raises VisibleChanged while it makes the window on
+        ' the first Show, before Invoke knows the form's thread, so the worker's first pass would
+        ' run off it.
+        CreateHandle()
 
     End Sub
 

@@ -28,6 +28,9 @@ Partial Friend Class UCDBLinkForm
 		MyBase.New()
 		'This call is required by the Windows Form Designer.
 		InitializeComponent()
+		' The window is made before Show: Mono raises Load while it makes the window on the first
+		' Show, before Invoke knows the form's thread, so the worker's first pass would run off it.
+		CreateHandle()
 	End Sub
 	
 	Private Sub UpdateLinkFilePath()
