@@ -31,7 +31,7 @@ Public Class AddInHost
         If Not Environment.GetEnvironmentVariable("PATH").Contains("notepad") Then
             Environment.SetEnvironmentVariable("PATH", IO.Path.Combine(RepoRoot(), "stubs", "notepad") & IO.Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
         End If
-        Registry.CurrentUser.DeleteSubKeyTree(RegPath, False)
+        DeleteKey(RegPath)
         ForgetOpenedKeys()
         If WriteRegistry Then
             Setup.Setup.WriteValues(RepoRoot())
@@ -45,6 +45,16 @@ Public Class AddInHost
         AddIn.OnAddInsUpdate(Nothing)
         AddIn.OnStartupComplete(Nothing)
         If CDbl(Version) >= 12 Then AddIn.RibbonOnLoad(Ribbon)
+    End Sub
+
+    ''' <summary>
+    ''' Mono's registry saves a written key from a timer three seconds later, under a lock on its
+    ''' KeyHandler type, so a key tree is deleted under that lock, not while a save writes into it.
+    ''' </summary>
+    Public Shared Sub DeleteKey(ByVal KeyPath As String)
+        SyncLock If(Type.GetType("Microsoft.Win32.KeyHandler"), GetType(AddInHost))
+            Registry.CurrentUser.DeleteSubKeyTree(KeyPath, False)
+        End SyncLock
     End Sub
 
     ''' <summary>

@@ -22,7 +22,7 @@ Public Class InstallerTests
 
     <Fact>
     Public Sub InstallRemovesTheOldAddInEntriesAndTheBeta1Registration()
-        Registry.CurrentUser.DeleteSubKeyTree(Office, False)
+        AddInHost.DeleteKey(Office)
         Dim OldDir = IO.Path.Combine(IO.Path.GetTempPath(), "beta1-" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(OldDir)
         Using Options = Registry.CurrentUser.CreateSubKey(Office & "\12.0\Excel\Options")
@@ -52,12 +52,12 @@ Public Class InstallerTests
         Assert.Equal({"OPEN"}, Values(Office & "\Common\Excel\Options"))
         Assert.Null(Values(Office & "\Excel\AddIns\DalrefenTestPlanExcelAddIn.Connect"))
         Assert.False(IO.Directory.Exists(OldDir))
-        Registry.CurrentUser.DeleteSubKeyTree(Office, False)
+        AddInHost.DeleteKey(Office)
     End Sub
 
     <Fact>
     Public Sub InstallWithoutOfficeKeysGoesOnQuietly()
-        Registry.CurrentUser.DeleteSubKeyTree(Office, False)
+        AddInHost.DeleteKey(Office)
         Using Answers As New Dialogs()
             Dim State As New Hashtable()
             Action(IO.Path.GetTempPath()).Install(State)
