@@ -460,12 +460,15 @@ SelectItem:
     Private Sub UpdateColumnsOrder(ByRef List As ListBox, ByVal Increment As Integer)
         Dim CurrentIndex As Integer ' the absolute current indexes
         Dim Index As Integer        ' index through the movearry
+        ' Up moves go forward and down moves go backward, so each move only shifts positions
+        ' already handled. Example: with 3 and 4 selected, moving up sends 3 to 2, and 4 is still
+        ' at 4 and goes to 3. A list box may drop the selection of later items when one is
+        ' removed, so the positions are taken before the moves and selected again after them.
+        Dim SelectedPositions(List.SelectedIndices.Count - 1) As Integer
+        List.SelectedIndices.CopyTo(SelectedPositions, 0)
         If Increment < 0 Then       ' move up list go through forward
-            ' Up moves go forward and down moves go backward, so each move only shifts indices
-            ' already handled and the pending SelectedIndices stay valid. Example: with 3 and 4
-            ' selected, moving up sends 3 to 2, and 4 is still at 4 and goes to 3.
-            For Index = 0 To List.SelectedIndices.Count - 1
-                CurrentIndex = List.SelectedIndices(Index)
+            For Index = 0 To UBound(SelectedPositions)
+                CurrentIndex = SelectedPositions(Index)
                 MoveItemInList(List, CurrentIndex, CurrentIndex + Increment)
             Next
         ElseIf Increment > 0 Then ' move down go through list backwards
@@ -474,5 +477,8 @@ SelectItem:
                 MoveItemInList(List, CurrentIndex, CurrentIndex + Increment)
             Next
         End If
+        For Each CurrentIndex In SelectedPositions
+            List.SetSelected(CurrentIndex + Increment, True)
+        Next
     End Sub
 End Class

@@ -8,11 +8,20 @@ Public Class EditorTests
     End Function
 
     <Fact>
-    Public Sub NewTestPlanMakesASheetWithTitlesSampleRowsAndFrozenPanes()
-        Using Host As New AddInHost(), Answers As New Dialogs(Dialogs.Enter(Of CreateTPForm)("TPNameTextBox", "Alu"))
+    Public Sub NewTestPlanMakesASheetWithTheColumnsInTheChosenOrderTitlesSampleRowsAndFrozenPanes()
+        Dim MoveLinkAndGoal = Dialogs.OnForm(Of CreateTPForm)(Sub(f)
+                                                                  Dim Columns = Dialogs.Find(Of ListBox)(f, "TPColumnsListBox")
+                                                                  Columns.SetSelected(3, True)
+                                                                  Columns.SetSelected(6, True)
+                                                                  For Each Move In {"UpColumnOrderButton", "DownColumnOrderButton", "UpColumnOrderButton"}
+                                                                      Dialogs.Find(Of Button)(f, Move).PerformClick()
+                                                                  Next
+                                                                  Dialogs.Enter(Of CreateTPForm)("TPNameTextBox", "Alu")(f)
+                                                              End Sub)
+        Using Host As New AddInHost(), Answers As New Dialogs(MoveLinkAndGoal)
             Host.Click("NewTPButton")
             Assert.Equal("Alu", Host.App.ActiveSheet.Name)
-            Assert.Equal("Section,Title,Description,Link,Type,Weight,Goal", Host.Column(2, 3).Split(","c).First() & "," & String.Join(",", Enumerable.Range(3, 6).Select(Function(c) Host.Cell(3, c))))
+            Assert.Equal("Section,Title,Link,Description,Type,Goal,Weight", Host.Column(2, 3).Split(","c).First() & "," & String.Join(",", Enumerable.Range(3, 6).Select(Function(c) Host.Cell(3, c))))
             Assert.True(CBool(Host.Sheet.Cells(3, 2).Font.Bold))
             Assert.Equal("1,1.1,2", Host.Column(2))
             Assert.True(Host.App.ActiveWindow.FreezePanes)
