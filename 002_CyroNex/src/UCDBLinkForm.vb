@@ -324,6 +324,8 @@ Partial Friend Class UCDBLinkForm
 				If String.Compare(UCDBLinkData.LastModifiedDate.ToString, ucdbLinkFileLastModDate.ToString) <> 0 Then
 					If MsgBox("UCDB File: " & UCDBLinkData.UCDBFilePath & vbCrLf & "Last Written Date (at Link Extraction): " & UCDBLinkData.LastModifiedDate.ToString & vbCrLf & "Last Written Date (Now):                " & ucdbLinkFileLastModDate & vbCrLf & "Do you want to re-extract link data?", MsgBoxStyle.Information Or MsgBoxStyle.YesNo, "Links Data Out of Date") = MsgBoxResult.No Then
 						GeneralSupportFunctions.AddToStrDynamicArray(tabName, OutOfDateUntabedSheetNames)
+					Else
+						UCDBLinkData.AddUCDBLinkRecord(tabName)
 					End If
 				End If
 			End If

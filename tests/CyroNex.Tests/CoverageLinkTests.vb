@@ -14,8 +14,8 @@ Public Class CoverageLinkTests
         Return Form
     End Function
 
-    Private Shared Sub Link(ByVal Host As AddInHost)
-        Using Answers As New Dialogs(Dialogs.FileName(Sample), Dialogs.Press("OK"))
+    Private Shared Sub Link(ByVal Host As AddInHost, Optional ByVal UCDB As String = Nothing)
+        Using Answers As New Dialogs(Dialogs.FileName(If(UCDB, Sample)), Dialogs.Press("OK"))
             Host.Click("CreateLinkButton")
             Assert.Contains("Links extraction completed", Answers.Seen.Last())
         End Using
@@ -183,6 +183,26 @@ Public Class CoverageLinkTests
             Dialogs.Find(Of Button)(Form, "AddButton").PerformClick()
             Assert.Equal("-format Excel ""child.xml""|XML", Host.Cell(6, 4) & "|" & Host.Cell(6, 5))
             Dialogs.Find(Of Button)(Form, "DoneButton").PerformClick()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LinkEntryReExtractsAChangedUCDBWhenTheUserAgrees()
+        Using Host As New AddInHost()
+            Dim Changed = IO.Path.Combine(Host.Scratch, "changed.ucdb")
+            IO.File.Copy(Sample, Changed)
+            Host.Plan("Section|Title|Link|Type", "1|First||")
+            Link(Host, Changed)
+            IO.File.AppendAllText(Changed, String.Join(vbTab, "object", "CoverPoint", "top/alu/cg_ops/cp_mul", "cp_mul", "0", "mul=0", "") & vbLf)
+            IO.File.SetLastWriteTime(Changed, DateTime.Now.AddMinutes(1))
+            Using Answers As New Dialogs(Dialogs.Press("Yes"), Dialogs.FileName(Changed), Dialogs.Press("OK"))
+                Dim Form = OpenLinkEntry(Host)
+                Assert.True(Answers.AllAnswered)
+                Dialogs.Find(Of ListBox)(Form, "CoverageTypeListBox").SelectedItem = "CoverPoint"
+                Dialogs.WaitFor(Function() Dialogs.Find(Of ListBox)(Form, "LinkValuesListBox").Items.Contains("cp_mul"))
+                Assert.Equal(IO.File.GetLastWriteTime(Changed).ToString(), Host.Cell(1, 7, "_LINK_DETAILS"))
+                Dialogs.Find(Of Button)(Form, "DoneButton").PerformClick()
+            End Using
         End Using
     End Sub
 
