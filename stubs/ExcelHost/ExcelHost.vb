@@ -108,7 +108,8 @@ Public Module ExcelHost
                                      For Each Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso Announced.Add(f)).ToList()
                                          Dim Message = MessageText(Form)
                                          Console.WriteLine("window: " & Form.Text & If(Message Is Nothing, "", " | " & Message.Replace(vbCr, "").Replace(vbLf, " / ")))
-                                         Focus(Form)
+                                         ' Posted, so that a dialog its Activated opens does not hold up this timer.
+                                         Invoker.BeginInvoke(New MethodInvoker(Sub() Focus(Form)))
                                      Next
                                      Announced.RemoveWhere(Function(f) Not f.Visible)
                                  End Sub
