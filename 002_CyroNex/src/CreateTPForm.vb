@@ -472,8 +472,8 @@ SelectItem:
                 MoveItemInList(List, CurrentIndex, CurrentIndex + Increment)
             Next
         ElseIf Increment > 0 Then ' move down go through list backwards
-            For Index = List.SelectedIndices.Count - 1 To 0 Step -1
-                CurrentIndex = List.SelectedIndices(Index)
+            For Index = UBound(SelectedPositions) To 0 Step -1
+                CurrentIndex = SelectedPositions(Index)
                 MoveItemInList(List, CurrentIndex, CurrentIndex + Increment)
             Next
         End If
