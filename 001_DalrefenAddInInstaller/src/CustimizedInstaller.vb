@@ -15,9 +15,13 @@ Public Class CustimizedInstaller
         Return System.Runtime.InteropServices.RuntimeEnvironment.GetRuntimeDirectory() & "regasm.exe"
     End Function
     Private Function GetRegAsmPath64() As String
-        ' String.Replace changes every "Framework" in the runtime path, so
-        ' "...\Framework\<version>\regasm.exe" becomes "...\Framework64\<version>\regasm.exe".
-        Return GetRegAsmPath().Replace("Framework", "Framework64")
+        ' "...\Framework\<version>\regasm.exe" becomes "...\Framework64\<version>\regasm.exe". A path
+        ' that already holds Framework64 (the 64-bit runtime) is kept, and where that regasm is
+        ' missing (a 32-bit system) the runtime's own is used.
+        Dim RegAsmPath As String = GetRegAsmPath()
+        If Not RegAsmPath.Contains("Framework64") Then RegAsmPath = RegAsmPath.Replace("Framework", "Framework64")
+        If Not File.Exists(RegAsmPath) Then Return GetRegAsmPath()
+        Return RegAsmPath
     End Function
 
     Private Function GetInstallDir() As String
@@ -77,7 +81,16 @@ Public Class CustimizedInstaller
                                     RegistrySupport.DeleteKeyValue(ExcelOptionsRegKey, RegKeyName)
 
                                     ' Only the first matching entry is deleted. The entries after
-                                    ' it keep their names.
+                                    ' it move down one name each, so the sequence keeps no gap
+                                    ' at which Excel would stop reading.
+                                    KeyValue = RegistrySupport.GetKeyValue(ExcelOptionsRegKey, KeyNameStart & (ItemIndex + 1).ToString())
+                                    While KeyValue <> Nothing
+                                        RegistrySupport.SetKeyValue(ExcelOptionsRegKey, RegKeyName, KeyValue, RegistryValueKind.String)
+                                        ItemIndex = ItemIndex + 1
+                                        RegKeyName = KeyNameStart & ItemIndex.ToString()
+                                        RegistrySupport.DeleteKeyValue(ExcelOptionsRegKey, RegKeyName)
+                                        KeyValue = RegistrySupport.GetKeyValue(ExcelOptionsRegKey, KeyNameStart & (ItemIndex + 1).ToString())
+                                    End While
                                     Exit While
                                 Else
                                     ItemIndex = ItemIndex + 1
@@ -139,6 +152,7 @@ Public Class CustimizedInstaller
             AddInReg = RegistrySupport.OpenSubKey(AddInsReg, "DalrefenTestPlanExcelAddIn.Connect")
 
             If AddInReg Is Nothing Then
+                RegistrySupport.CloseRegKey(AddInsReg)
                 Exit Sub
             End If
             ' Both values are read before the subtree is deleted, because they are gone
@@ -151,8 +165,8 @@ Public Class CustimizedInstaller
             RegistrySupport.DeleteSubKeyTree(AddInsReg, "DalrefenTestPlanExcelAddIn.Connect")
 
             ' This uses the regasm from the current runtime directory, not the Framework64 one.
-            ' The stored path is passed to regasm without quotes.
-            MenuSupport.RunCommand(GetRegAsmPath(), "/u " & Key, InstallDir)
+            ' The stored path is quoted, as it may hold spaces.
+            MenuSupport.RunCommand(GetRegAsmPath(), "/u """ & Key & """", InstallDir)
 
             ' The directory is deleted only after unregistering, because regasm needs the DLL
             ' file.
@@ -195,9 +209,9 @@ Public Class CustimizedInstaller
             End If
         Catch ex As Exception
 
-            ' The error is shown but not rethrown, so the installer continues as if Install
-            ' succeeded.
+            ' The error is shown, then rethrown, so the setup fails and rolls back.
             MsgBox(MsgErrorHandler.GetErrorMsg(MsgErrorHandler.ErrorMsgEnum.problems_occured_while_event_try_later, "installation", "installed", "reinstall"), MsgBoxStyle.Critical, MsgErrorHandler.GetErrorTitle(MsgErrorHandler.ErrorMsgTitleEnum.Exception_Error))
+            Throw
         End Try
     End Sub
 

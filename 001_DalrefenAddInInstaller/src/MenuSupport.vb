@@ -23,10 +23,11 @@ Module MenuSupport
             proc.StartInfo.CreateNoWindow = True
 
             If (proc.Start()) Then
-                proc.WaitForExit()
-
+                ' Both pipes are read while the process runs, so a full one cannot stall it.
+                Dim ErrorReading As System.Threading.Tasks.Task(Of String) = proc.StandardError.ReadToEndAsync()
                 Dim Output As String = proc.StandardOutput.ReadToEnd
-                Dim Output2 As String = proc.StandardError.ReadToEnd()
+                proc.WaitForExit()
+                Dim Output2 As String = ErrorReading.Result
 
                 ' When standard output is empty, only standard error is returned. Otherwise both
                 ' are returned, joined by CRLF.
@@ -43,6 +44,8 @@ Module MenuSupport
         Catch ex As Exception
             ' Exceptions, such as a missing executable, return Nothing.
             Return Nothing
+        Finally
+            proc.Dispose()
         End Try
     End Function
 

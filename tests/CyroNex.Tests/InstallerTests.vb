@@ -47,7 +47,8 @@ Public Class InstallerTests
             Action(IO.Path.GetTempPath()).Install(State)
             Assert.Empty(Answers.Seen)
         End Using
-        Assert.Equal({"OPEN", "OPEN2"}, Values(Office & "\12.0\Excel\Options"))
+        Assert.Equal({"OPEN", "OPEN1"}, Values(Office & "\12.0\Excel\Options"))
+        Assert.Equal("dalrefen_tracker.xla", Registry.CurrentUser.OpenSubKey(Office & "\12.0\Excel\Options").GetValue("OPEN1"))
         Assert.Equal({"C:\other.xla"}, Values(Office & "\11.0\Excel\Add-in Manager"))
         Assert.Equal({"OPEN"}, Values(Office & "\Common\Excel\Options"))
         Assert.Null(Values(Office & "\Excel\AddIns\DalrefenTestPlanExcelAddIn.Connect"))
@@ -78,9 +79,9 @@ Public Class InstallerTests
     End Sub
 
     <Fact>
-    Public Sub AMissingInstallDirIsReportedAndNotThrown()
+    Public Sub AMissingInstallDirIsReportedAndFailsOnlyTheInstall()
         Using Answers As New Dialogs(Dialogs.Press("OK"), Dialogs.Press("OK"))
-            Action(Nothing).Install(New Hashtable())
+            Assert.ThrowsAny(Of Exception)(Sub() Action(Nothing).Install(New Hashtable()))
             Action(Nothing).Uninstall(Nothing)
             Assert.Equal(2, Answers.Seen.Count)
         End Using
