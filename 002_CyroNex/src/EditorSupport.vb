@@ -592,11 +592,11 @@ FinishSheetProcessing:
         Dim CurSectionLoc, PrevSectionLoc As EditorSupport.SecLoc
         Dim SectionLevel As Integer
         Dim OpStatus As Boolean
-        Dim ColStart, ColEnd As Char
+        Dim ColStart, ColEnd As String
 
         ' ------------- Define the columns range to be used for swaping -----------------
-        ColStart = Chr(64 + TPStartColumn)
-        ColEnd = Chr(64 + TPLastColumn)
+        ColStart = GetColumnString(TPStartColumn)
+        ColEnd = GetColumnString(TPLastColumn)
 
         ' --------------------------- Determine the current and previous section range ------------------------
         CurSectionLoc = LocateSection(SheetName, SectionNum)

@@ -199,15 +199,18 @@ Friend Module ExcelObjectsHandlers
     End Function
 
     ''' <summary>
-    ''' This routine has no culture switch and no Try. An exception from Delete goes straight to the
-    ''' caller before the following line runs.
+    ''' This routine has no culture switch and no Catch. An exception from Delete goes straight to
+    ''' the caller, after the alerts are turned back on.
     ''' </summary>
     Public Sub DeleteSheetSilently(ByVal SheetName As String)
         ' Stops Excel's confirmation prompt for deleting a sheet, so the delete completes without
         ' user input.
         AddInGlobalVariables.ExcelApplication.DisplayAlerts = False
-        AddInGlobalVariables.ExcelApplication.Worksheets(SheetName).Delete()
-        AddInGlobalVariables.ExcelApplication.DisplayAlerts = True
+        Try
+            AddInGlobalVariables.ExcelApplication.Worksheets(SheetName).Delete()
+        Finally
+            AddInGlobalVariables.ExcelApplication.DisplayAlerts = True
+        End Try
     End Sub
 
     Public Function SetCellValue(ByVal SheetName As String, ByVal Row As Long, ByVal Column As Integer, ByVal Value As String) As Boolean
@@ -322,9 +325,9 @@ Friend Module ExcelObjectsHandlers
     End Function
 
     Public Function InsertColumn(ByVal SheetName As String, ByVal newRowLoc As Long) As Boolean
-        ' Column number to letter: 1 gives "A", 3 gives "C", so the range string for 3 is "C:C".
-        ' It is worked out before the Try and before the location is checked.
-        Dim strColName As Char = Chr(CInt(64 + newRowLoc))
+        ' Column number to letters: 3 gives "C" and 28 gives "AB", so the range string for 3 is
+        ' "C:C". It is worked out before the Try and before the location is checked.
+        Dim strColName As String = TestplanSupport.GetColumnString(CInt(newRowLoc))
 
         Try
             SetUSCultureInfo()

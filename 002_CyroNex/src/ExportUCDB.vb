@@ -49,6 +49,7 @@ Module ExportUCDB
 
             MsgBox(GetErrorMsg(ErrorMsgEnum.can_not_locate_xml2ucdb_exe_file), _
                    MsgBoxStyle.Information, GetErrorTitle(ErrorMsgTitleEnum.Export_Testplan_Failure))
+            Exit Sub
         End If
 
         'Set up the xml2ucdb options

@@ -95,10 +95,11 @@ Module ExportXML
 
                     If Not (String.IsNullOrEmpty(RelativePath)) Then
                         'Replace any relative paths to point to full absolute path
-                        CellValue = CellValue.Replace("./", RelativePath & "\")
-                        CellValue = CellValue.Replace(".\", RelativePath & "\")
+                        ' Parent paths go first, since "../" holds "./".
                         CellValue = CellValue.Replace("../", Path.GetDirectoryName(RelativePath) & "\")
                         CellValue = CellValue.Replace("..\", Path.GetDirectoryName(RelativePath) & "\")
+                        CellValue = CellValue.Replace("./", RelativePath & "\")
+                        CellValue = CellValue.Replace(".\", RelativePath & "\")
                     End If
 
                     'Adding the root option if not defined in the link

@@ -119,10 +119,10 @@ Friend Class FormatTPForm
         Loop
 
         ' Testplan part is detected, now update the testplan column and row textbox value
-        StartColumnTextBox.Text = Chr(64 + DetectedStartCol)
-        ' Converts a column number to its letter, e.g. 3 gives Chr(67) = "C". This holds only for
-        ' columns 1 to 26, the range GetColumnNum reads back.
-        LastColumnTextBox.Text = Chr(64 + DetectedLastCol)
+        StartColumnTextBox.Text = TestplanSupport.GetColumnString(DetectedStartCol)
+        ' Converts a column number to its letters, e.g. 3 gives "C" and 28 gives "AB", as
+        ' GetColumnNum reads them back.
+        LastColumnTextBox.Text = TestplanSupport.GetColumnString(DetectedLastCol)
         StartRowTextBox.Text = DetectedStartRow
         LastRowTextBox.Text = DetectedLastRow
 
@@ -152,9 +152,9 @@ Friend Class FormatTPForm
         If IsNumeric(TextBoxVal) = True Then
             Return Integer.Parse(TextBoxVal)
         Else
-            ' Only the first character counts, so "c" gives 67 - 64 = 3 and "AB" reads as 1. An
-            ' empty box throws here, and OkButton_Click's Catch reports it.
-            Return AscW(UCase(TextBoxVal(0))) - 64
+            ' Letters in either case, so "c" gives 3 and "AB" gives 28. An empty box throws here,
+            ' and OkButton_Click's Catch reports it.
+            Return TestplanSupport.GetColumnNum(UCase(TextBoxVal(0) & TextBoxVal.Substring(1)))
         End If
 
     End Function

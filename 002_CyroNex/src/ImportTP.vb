@@ -22,7 +22,7 @@ Module ImportTP
         Dim LinkExclColumnPos As Integer
         ''' <summary>
         ''' Cell references are appended with no separator. For example, column 4, row 7 gives "D7",
-        ''' since Chr(4 + 64) is "D".
+        ''' since column 4 is "D".
         ''' </summary>
         Dim CellExceededMaxCharCount As String
     End Structure
@@ -152,7 +152,7 @@ Module ImportTP
                 If AttrCellsValues(CellIndex).Length > 32767 Then
                     'Keeping the cell location cell value exceeded the maximum character count
                     CallBackData.CellExceededMaxCharCount = CallBackData.CellExceededMaxCharCount & _
-                                                            Chr(ColIndex + 64) & CallBackData.RowIndex
+                                                            GetColumnString(ColIndex) & CallBackData.RowIndex
                 Else
                     'There is a problem with the the first cell starting with "="
                     'because excel will add a formula, so add an

@@ -173,10 +173,12 @@ Module MenuSupport
                     Return True
                 End If
             End While
-            file.Close()
             Return True
         Catch
             Return False
+        Finally
+            ' Closes the file on every way out, the callback's early stop and a failed read too.
+            If file IsNot Nothing Then file.Close()
         End Try
 
     End Function
@@ -216,10 +218,12 @@ Module MenuSupport
             myapp.StartInfo.CreateNoWindow = True
             If (myapp.Start = True) Then
                 ' Returns standard output followed by standard error, or only standard error when
-                ' there is no output. Callers search this text for result messages.
-                myapp.WaitForExit()
+                ' there is no output. Callers search this text for result messages. Both pipes are
+                ' read while the tool runs, so a full one cannot stall it.
+                Dim StdErrReading As System.Threading.Tasks.Task(Of String) = myapp.StandardError.ReadToEndAsync()
                 StdOut = myapp.StandardOutput.ReadToEnd()
-                StdErr = myapp.StandardError.ReadToEnd()
+                myapp.WaitForExit()
+                StdErr = StdErrReading.Result
                 If Not String.IsNullOrEmpty(StdOut) Then
                     Return StdOut & vbCrLf & StdErr
                 Else

@@ -207,9 +207,9 @@ Module TestplanSupport
         ' Bit 16 of Settings turns on automatic column widths.
         AutoWidth = (AddInGlobalVariables.Settings And 16) > 0
 
-        ' Chr(64 + n) maps 1 to "A" through 26 to "Z" and yields a single letter only.
-        FirstColumnLetter = Chr(64 + AddInGlobalVariables.TPStartColumn)
-        LastColumnLetter = Chr(64 + AddInGlobalVariables.TPLastColumn)
+        ' GetColumnString maps 1 to "A", 26 to "Z" and 27 to "AA".
+        FirstColumnLetter = GetColumnString(AddInGlobalVariables.TPStartColumn)
+        LastColumnLetter = GetColumnString(AddInGlobalVariables.TPLastColumn)
 
         ExcelObjectsHandlers.SetRangeBorderStyle(ExcelObjectsHandlers.GetRange(SheetName, FirstColumnLetter & AddInGlobalVariables.TPStartRow & ":" & LastColumnLetter & AddInGlobalVariables.TPLastRow))
 
@@ -234,7 +234,7 @@ Module TestplanSupport
 
         ColorCurrentRow = ColorOne
         For Column = AddInGlobalVariables.TPStartColumn To AddInGlobalVariables.TPLastColumn
-            ColumnLetter = Chr(Column + 64)
+            ColumnLetter = GetColumnString(Column)
             ' Columns alternate, not rows: the first table column gets ColorOne, the next
             ' ColorTwo, and so on.
             ExcelObjectsHandlers.SetRangeInteriorColor(ExcelObjectsHandlers.GetRange(SheetName, ColumnLetter & AddInGlobalVariables.TPStartRow & ":" & ColumnLetter & AddInGlobalVariables.TPLastRow), ColorCurrentRow)
@@ -553,7 +553,7 @@ Module TestplanSupport
 
         'If active sheet not TP sheet then attempt to locate TP there
         If ExcelObjectsHandlers.GetActiveSheetName() <> SheetName Then
-            If LocateTestPlan(SheetName, False) = False Then Return False
+            If LocateTestPlan(SheetName, False) = False Then Return Nothing
         End If
 
         If Increment < 0 Then

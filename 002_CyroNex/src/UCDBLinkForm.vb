@@ -337,9 +337,9 @@ Partial Friend Class UCDBLinkForm
 	Private Sub UCDBLinkForm_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.FormClosing
 		Try
 			If BinProcess IsNot Nothing Then
-				' "exit" asks the parser to end its command loop. Errors here are ignored so
+				' "exit" asks a running parser to end its command loop. Errors here are ignored so
 				' closing still goes ahead.
-				BinProcess.StandardInput.WriteLine("exit")
+				If Not BinProcess.HasExited Then BinProcess.StandardInput.WriteLine("exit")
 				BinProcess.Dispose()
 			End If
 			If BinDialog IsNot Nothing Then
@@ -531,7 +531,7 @@ Partial Friend Class UCDBLinkForm
 				UpdateStatusStripLabel(MsgErrorHandler.GetErrorMsg(MsgErrorHandler.ErrorMsgEnum.show_bins_ignored_can_not_locate_ucdb_file), True)
 			ElseIf LinkValuesListBox.SelectedItems.Count = 0 Then 'no item selected
 				UpdateStatusStripLabel(MsgErrorHandler.GetErrorMsg(MsgErrorHandler.ErrorMsgEnum.show_bins_ignored_no_scope_selected), True)
-			ElseIf CoverageTypeListBox.SelectedIndex <> 7 AndAlso Not FullPathCheckBox.Checked Then
+			ElseIf CoverageTypeListBox.SelectedItem.ToString <> CoverageTypes(7) AndAlso Not FullPathCheckBox.Checked Then
 				UpdateStatusStripLabel(MsgErrorHandler.GetErrorMsg(MsgErrorHandler.ErrorMsgEnum.show_bins_ignored_full_path_must_be_selected), True)
 			Else
 				
@@ -550,7 +550,13 @@ Partial Friend Class UCDBLinkForm
 				IO.Directory.CreateDirectory(tmpParentFolder)
 				
 				' The process is started once and reused. Its output folder and UCDB path are
-				' fixed at that first start, and later clicks only send more commands.
+				' fixed at that first start, and later clicks only send more commands. A parser
+				' started on another UCDB file is ended, and a new one reads the current file.
+				If BinProcess IsNot Nothing AndAlso Not BinProcess.StartInfo.Arguments.EndsWith("""" & UCDBLinkData.UCDBFilePath & """") Then
+					If Not BinProcess.HasExited Then BinProcess.StandardInput.WriteLine("exit")
+					BinProcess.Dispose()
+					BinProcess = Nothing
+				End If
 				If BinProcess Is Nothing Then
 					BinProcess = New Diagnostics.Process
 					BinProcess.StartInfo.FileName = ucdbDataPath
@@ -571,7 +577,7 @@ Partial Friend Class UCDBLinkForm
 				' generating getbin command
 				For i As Integer = 0 To LinkValuesListBox.SelectedItems.Count - 1
 					scopeName = LinkValuesListBox.SelectedItems(i).ToString()
-					If CoverageTypeListBox.SelectedIndex = 3 OrElse CoverageTypeListBox.SelectedIndex = 4 OrElse CoverageTypeListBox.SelectedIndex = 5 Then
+					If CoverageTypeListBox.SelectedItem.ToString = CoverageTypes(3) OrElse CoverageTypeListBox.SelectedItem.ToString = CoverageTypes(4) OrElse CoverageTypeListBox.SelectedItem.ToString = CoverageTypes(5) Then
 						' Commas and colons in the scope name are turned into path separators
 						' before it is sent.
 						scopeName = scopeName.Replace(",", "/")
@@ -579,7 +585,7 @@ Partial Friend Class UCDBLinkForm
 					End If
 					
 					'Write the command sent to UCDBParser
-					If CoverageTypeListBox.SelectedIndex = 7 Then
+					If CoverageTypeListBox.SelectedItem.ToString = CoverageTypes(7) Then
 						getbinCmd = "getbinlinks -du """ & scopeName & """"
 					Else
 						getbinCmd = "getbinlinks -path """ & scopeName & """"

@@ -99,6 +99,7 @@ Class UCDBLinkRecord
 
         Dim NewRecordRowIndex As Long
         Dim tmpUntabedSheetName As String
+        Dim OldLinkDirectory As String = Nothing
 
         ' With no details sheet yet, the sheet is created and the record goes to row 1.
         If (UntabedSheetName = Nothing) Or Not SheetExists(LinkDetailsSheetName) Then
@@ -113,9 +114,9 @@ Class UCDBLinkRecord
                 tmpUntabedSheetName = GetCellValue(LinkDetailsSheetName, NewRecordRowIndex, UntabedSheetNameColumn)
 
                 If tmpUntabedSheetName = UntabedSheetName Then
-                    ' The old cache directory is deleted at this point, before any new file is
-                    ' chosen.
-                    DeleteDirectoryRecursive(GetCellValue(LinkDetailsSheetName, NewRecordRowIndex, LinkDirectoryPathColumn))
+                    ' The old cache directory is deleted once a new file is chosen, so a cancelled
+                    ' choice leaves the record and its cache as they were.
+                    OldLinkDirectory = GetCellValue(LinkDetailsSheetName, NewRecordRowIndex, LinkDirectoryPathColumn)
                     Exit Do
                 End If
 
@@ -129,6 +130,7 @@ Class UCDBLinkRecord
             Clear()
             Exit Sub
         End If
+        DeleteDirectoryRecursive(OldLinkDirectory)
 
         SetCellValue(LinkDetailsSheetName, NewRecordRowIndex, UntabedSheetNameColumn, UntabedSheetName)
         SetCellValue(LinkDetailsSheetName, NewRecordRowIndex, UCDBFilePathColumn, _UCDBFilePath)

@@ -189,8 +189,10 @@ Friend Class UCDBRuleForm
                     Box.Items.Add(Line)
                 End If
             Loop
+            Reader.Close()
 
-            Box.SelectedIndex = 0
+            ' A file with no names leaves the box as a missing file does.
+            If Box.Items.Count > 0 Then Box.SelectedIndex = 0 Else Box.Text = Nothing
         Else
             Box.Text = Nothing
         End If
@@ -216,6 +218,7 @@ Friend Class UCDBRuleForm
                     Box.Items.Add(TestCount)
                 End If
             Loop
+            Reader.Close()
 
             Box.SelectedIndex = 0
         Else
@@ -1008,6 +1011,12 @@ Friend Class UCDBRuleForm
                         If String.IsNullOrEmpty(TestName) = False Then
                             ComboBox1.Text = TestName
                         End If
+                    ElseIf TypeComboBox.SelectedIndex = 3 OrElse TypeComboBox.SelectedIndex = 5 Then
+                        FillComboBoxFromFile(ComboBox1, UCDBLinkData.LinkDirectory + "\DU")
+                    ElseIf TypeComboBox.SelectedIndex = 4 OrElse TypeComboBox.SelectedIndex = 6 Then
+                        FillComboBoxFromFile(ComboBox1, UCDBLinkData.LinkDirectory + "\Instance")
+                    ElseIf TypeComboBox.SelectedIndex = 7 Then
+                        FillComboBoxFromFile(ComboBox1, UCDBLinkData.LinkDirectory + "\GlobalAttr")
                     End If
                 ElseIf RuleSyntax = 1 Then
                     If TypeComboBox.SelectedIndex = 0 Then
@@ -1023,8 +1032,13 @@ Friend Class UCDBRuleForm
                                 FillComboBoxFromFile(ComboBox3, UCDBLinkData.LinkDirectory + "\Test_" + ComboBox2.Text)
                             End If
                         End If
+                    ElseIf TypeComboBox.SelectedIndex = 1 Then  'GLOBAL_ATTRIBUTE
+                        FillComboBoxFromFile(ComboBox1, UCDBLinkData.LinkDirectory + "\GlobalAttr")
                     ElseIf TypeComboBox.SelectedIndex = 3 Then  'OBJECT_COVERED
-                        FillTestNumComboBox(ComboBox2)
+                        FillTestNumComboBox(ComboBox3)
+                    ElseIf TypeComboBox.SelectedIndex = 4 Then  'COVERAGE
+                        ' ComboBox2 chooses whether box 4 lists DU or instance names.
+                        FillComboBoxFromFile(ComboBox4, UCDBLinkData.LinkDirectory + If(ComboBox2.SelectedIndex = 1, "\Instance", "\DU"))
                     End If
                 End If
             End If

@@ -21,6 +21,17 @@ Public Class CoverageLinkTests
         End Using
     End Sub
 
+    ''' <summary>A second plan on sheet Other, linked to the sample with "ctl" for "alu" and no global attribute.</summary>
+    Private Shared Sub LinkOtherPlan(ByVal Host As AddInHost)
+        Dim Other = IO.Path.Combine(Host.Scratch, "other.ucdb")
+        IO.File.WriteAllLines(Other, IO.File.ReadAllLines(Sample).Where(Function(l) Not l.StartsWith("attribute")).Select(Function(l) l.Replace("alu", "ctl")))
+        Host.App.Sheets.Add()
+        Host.App.ActiveSheet.Name = "Other"
+        Host.Plan("Section|Title|Link|Type", "1|First||")
+        Link(Host, Other)
+        Host.App.Sheets("Sheet1").Activate()
+    End Sub
+
     <Fact>
     Public Sub AnnotateFillsCoverageAcrossTabsWithTotalsAndRemoveClearsIt()
         Using Host As New AddInHost()
@@ -80,6 +91,12 @@ Public Class CoverageLinkTests
                 Host.Click("CreateLinkButton")
                 Assert.StartsWith("Remove Link Connection", Answers.Seen.Single())
             End Using
+            Using Answers As New Dialogs(Dialogs.Press("Yes"), Dialogs.Press("Cancel"))
+                Host.Click("CreateLinkButton")
+                Assert.True(Answers.AllAnswered)
+            End Using
+            Assert.Equal("Sheet1|" & Sample, Details(2))
+            Assert.True(IO.File.Exists(IO.Path.Combine(Host.Cell(2, 6, "_LINK_DETAILS").Replace("\", "/"), "CoverPoint")))
             Host.App.Sheets("Other").Activate()
             Using Answers As New Dialogs(Dialogs.Press("OK"), Dialogs.Press("OK"))
                 Host.Click("RemoveLinkButton")
@@ -131,6 +148,29 @@ Public Class CoverageLinkTests
             Next
             Assert.Equal({"OBJ_COVERED_BY_NUMTESTS:0:LT:1", "TEST_ATTRIBUTE:IN_NUM_TESTS:0:LT:seed:LT:1"}, Host.Cell(4, 4).Split(CChar(vbLf)))
             Assert.Equal("Rule", Host.Cell(4, 5))
+
+            LinkOtherPlan(Host)
+            Using Answers As New Dialogs()
+                For Each Syntax In {0, 1}
+                    AddInGlobalVariables.RuleSyntax = Syntax
+                    Dim Rule As New UCDBRuleForm()
+                    Rule.Show()
+                    Dialogs.Focus(Rule)
+                    Dialogs.Find(Of ComboBox)(Rule, "TypeComboBox").SelectedIndex = 3
+                    Host.App.Sheets(If(Syntax = 0, "Other", "Sheet1")).Activate()
+                    Dialogs.Focus(Rule)
+                    If Syntax = 0 Then
+                        Assert.Equal({"work.ctl"}, Dialogs.Find(Of ComboBox)(Rule, "ComboBox1").Items.Cast(Of String)())
+                        Dialogs.Find(Of ComboBox)(Rule, "TypeComboBox").SelectedIndex = 7
+                        Assert.Empty(Dialogs.Find(Of ComboBox)(Rule, "ComboBox1").Items)
+                    Else
+                        Assert.Equal("Less Than", Dialogs.Find(Of ComboBox)(Rule, "ComboBox2").Items(0))
+                        Assert.Equal(3, Dialogs.Find(Of ComboBox)(Rule, "ComboBox3").Items.Count)
+                    End If
+                    Rule.Close()
+                Next
+                Assert.Empty(Answers.Seen)
+            End Using
         End Using
     End Sub
 
@@ -207,10 +247,11 @@ Public Class CoverageLinkTests
     End Sub
 
     <Fact>
-    Public Sub LinkEntryWorksOnTheFormsThreadRulesNameThePickedTestAndADesignUnitShowsItsBins()
-        Using Host As New AddInHost()
+    Public Sub LinkEntryWorksOnTheFormsThreadRulesNameThePickedTestAndADesignUnitShowsItsBinsFromItsPlansUCDB()
+        Using Host As New AddInHost(Settings:=29)
             Host.Plan("Section|Title|Link|Type", "1|First||")
             Link(Host)
+            LinkOtherPlan(Host)
             Dim Form = OpenLinkEntry(Host)
             Dim Types = Dialogs.Find(Of ListBox)(Form, "CoverageTypeListBox"), Values = Dialogs.Find(Of ListBox)(Form, "LinkValuesListBox")
             Types.SelectedItem = "Test"
@@ -237,6 +278,16 @@ Public Class CoverageLinkTests
             Threading.Thread.Sleep(500)
             Assert.DoesNotContain("top/alu/cg_ops/cp_add/add", BinValues.Items.Cast(Of String)())
             Dialogs.WaitFor(Function() BinValues.Items.Count = 4)
+            Dialogs.Find(Of Button)(Bins, "DoneButton").PerformClick()
+
+            Host.App.Sheets("Other").Activate()
+            Dialogs.Focus(Form)
+            Dialogs.WaitFor(Function() Values.Items.Contains("work.ctl"))
+            Values.SelectedItem = "work.ctl"
+            Dialogs.Find(Of Button)(Form, "ShowBinsButton").PerformClick()
+            Assert.True(Bins.Visible)
+            Dialogs.Find(Of ListBox)(Bins, "BinTypeListBox").SelectedItem = "CoverPoint"
+            Dialogs.WaitFor(Function() BinValues.Items.Contains("top/ctl/cg_ops/cp_add/add"))
             Dialogs.Find(Of Button)(Bins, "DoneButton").PerformClick()
             Dialogs.Find(Of Button)(Form, "DoneButton").PerformClick()
         End Using

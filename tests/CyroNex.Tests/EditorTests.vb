@@ -109,13 +109,19 @@ Public Class EditorTests
 
     <Fact>
     Public Sub InsertUserColumnTakesItsNameFromTheDialog()
-        Using Host As New AddInHost(), Answers As New Dialogs(Dialogs.Enter(Of NewColumnNameForm)("ColumnNameTextBox", "Owner"))
+        Using Host As New AddInHost(), Answers As New Dialogs(Dialogs.Enter(Of NewColumnNameForm)("ColumnNameTextBox", "Owner"), Dialogs.Enter(Of NewColumnNameForm)("ColumnNameTextBox", "Late"))
             Host.Plan("Section|Title|Link", "1|First|a", "2|Second|b")
             Host.SelectRange("D4")
             Host.Click("InsertUserColumnButton")
             Assert.Equal("Link,Owner", Host.Cell(3, 4) & "," & Host.Cell(3, 5))
             Assert.True(CBool(Host.Sheet.Cells(3, 5).Font.Bold))
             Assert.Equal("a", Host.Cell(4, 4))
+
+            Host.Plan("Section|Title|" & String.Join("|", Enumerable.Range(4, 25).Select(Function(c) "C" & c)), "1")
+            Host.SelectRange("AA4")
+            Host.Click("InsertUserColumnButton")
+            Assert.Equal("C27,Late,C28", String.Join(",", {27, 28, 29}.Select(Function(c) Host.Cell(3, c))))
+            Assert.Equal(2, Answers.Seen.Count)
         End Using
     End Sub
 
@@ -162,11 +168,13 @@ Public Class EditorTests
     <Fact>
     Public Sub FormatTestplanFormatsTheRangeTheModelessFormNames()
         Using Host As New AddInHost()
-            Host.Plan("Section|Title|Weight||Owner", "1|First", "2|Second")
+            Host.Plan("Section|Title|Weight||Owner" & String.Concat(Enumerable.Repeat("|", 21)) & "|Past Z", "1|First", "2|Second")
             Host.Fill("B7", "3|Third")
             Using Answers As New Dialogs(Dialogs.OnForm(Of FormatTPForm)(Sub(f)
                                                                              Host.SelectRange("B7")
                                                                              Dialogs.Find(Of Button)(f, "LastRowPickUpButton").PerformClick()
+                                                                             Host.SelectRange("AB7")
+                                                                             Dialogs.Find(Of Button)(f, "LastColumnPickUpButton").PerformClick()
                                                                              Dialogs.Find(Of Button)(f, "OkButton").PerformClick()
                                                                          End Sub))
                 Host.Click("FormatTestplanButton")

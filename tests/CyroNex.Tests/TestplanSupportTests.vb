@@ -46,6 +46,9 @@ Public Class TestplanSupportTests
             Assert.False(TestplanSupport.LocateTestPlan("Sheet1", True))
             Assert.False(TestplanSupport.LocateTestPlan("NoSuchSheet", True))
             Assert.StartsWith("TestPlan Location Error", Answers.Seen.Single())
+            Assert.Null(TestplanSupport.NavigateSection("NoSuchSheet", "1", 1, 4, 1))
+            Assert.ThrowsAny(Of Exception)(Sub() ExcelObjectsHandlers.DeleteSheetSilently("NoSuchSheet"))
+            Assert.True(Host.App.DisplayAlerts)
         End Using
     End Sub
 End Class

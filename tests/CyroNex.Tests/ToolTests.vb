@@ -14,8 +14,22 @@ Public Class ToolTests
             Assert.Equal({"ucdb", "title" & vbTab & "Testplan", "fields" & vbTab & "Section" & vbTab & "Title" & vbTab & "Link" & vbTab & "Type",
                           "row" & vbTab & "1" & vbTab & "Arithmetic" & vbTab & "top/alu/cg_ops" & vbTab & "CoverGroup", "row" & vbTab & "1.1" & vbTab & "Add" & vbTab & vbTab, "row" & vbTab & "2" & vbTab & "Control" & vbTab & vbTab},
                          IO.File.ReadAllLines(Ucdb))
-            Assert.Contains("-rowcomments", IO.File.ReadAllText(IO.Path.Combine(AddInGlobalVariables.TmpPath, "TestplanToUCDBlog.txt")))
+            Dim Log = IO.Path.Combine(AddInGlobalVariables.TmpPath, "TestplanToUCDBlog.txt")
+            Assert.Contains("-rowcomments", IO.File.ReadAllText(Log))
             Assert.False(IO.File.Exists(IO.Path.Combine(AddInGlobalVariables.TmpPath, "cmd.bat")))
+
+            IO.File.Delete(Log)
+            Using Answers As New Dialogs(Dialogs.Press("OK"))
+                ExportUCDB.ExportToUCDB(Ucdb, IO.Path.Combine(Host.Scratch, "missing"), Nothing, Xml, AddInGlobalVariables.TmpPath, "10.4", "Plan")
+                Assert.Single(Answers.Seen)
+            End Using
+            Assert.False(IO.File.Exists(Log))
+
+            IO.Directory.CreateDirectory(IO.Path.Combine(Host.Scratch, "plans"))
+            Host.App.ActiveWorkbook.SaveAs(IO.Path.Combine(Host.Scratch, "plans", "plan.xls"))
+            Host.Fill("D6", "../child.xml|XML")
+            ExportXML.ExportToXML(Xml, "Sheet1", True)
+            Assert.Contains("<Cell>-root 2 " & Host.Scratch & "\child.xml</Cell>", IO.File.ReadAllText(Xml))
         End Using
     End Sub
 
