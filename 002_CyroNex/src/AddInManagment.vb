@@ -151,6 +151,9 @@ Module AddInManagment
                 End If
             Next
         End If
+        RegistrySupport.CloseRegKey(xml2ucdbKey)
+        RegistrySupport.CloseRegKey(DalrefenKey)
+        RegistrySupport.CloseRegKey(BasicKey)
         ' Must run after Settings is assigned, or CoverageTypesEnable reflects the old value.
         UpdateSettingsVar()
     End Sub

@@ -103,7 +103,7 @@ Public Class Connect
     Public Sub OnDisconnection(ByVal RemoveMode As Extensibility.ext_DisconnectMode, ByRef custom As System.Array) Implements Extensibility.IDTExtensibility2.OnDisconnection
         Try
             'If  ExcelVersion < 12 then the host is using CommandBar, In 2007 (version 12 and above) we will use Tab
-            If ExcelVersion < 12 Then
+            If ExcelVersion < 12 And ExcelVersion > 0 Then
                 RemoveDalrefenCommandBar()
             End If
         Catch ex As Exception

@@ -37,7 +37,7 @@ Module ExportXML
             XMLStream.WriteLine(AddXMLComment("WorkBook Path: " & WBOpenPath))
         End If
 
-        XMLStream.WriteLine(AddXMLComment("Date: " & TimeOfDay.ToString()))
+        XMLStream.WriteLine(AddXMLComment("Date: " & Now.ToString()))
     End Sub
 
     Private Sub WriteStartTags()

@@ -100,8 +100,8 @@ Friend Class FormatTPForm
         SearchDone = False
         ColCount = DetectedStartCol
 
-        ' Unlike the row scan, this count is never reset by a filled cell. The scan therefore ends
-        ' at the eleventh empty header cell in total, not the eleventh in a row.
+        ' As in the row scan, a filled cell resets this count, so the scan ends at the eleventh
+        ' empty header cell in a row.
         Do Until SearchDone = True
             CellValue = ExcelObjectsHandlers.GetCellValue(ExcelObjectsHandlers.GetActiveSheetName(), _
                                                               DetectedStartRow, ColCount)
@@ -113,6 +113,7 @@ Friend Class FormatTPForm
                     SearchDone = True
                 End If
             Else
+                EmptyTitleCellCount = 0
                 DetectedLastCol = ColCount
             End If
             ColCount += 1

@@ -154,6 +154,7 @@ Module MenuEvents
                 DefaultUCDBVer = NewestVer
                 Dim RootKey As RegistryKey = OpenDalrefenAddInReg(True)
                 SetKeyValue(RootKey, "DefaultUCDBVer", DefaultUCDBVer, RegistryValueKind.DWord)
+                CloseRegKey(RootKey)
             End If
             If String.IsNullOrEmpty(UCDBFilePath) Then Exit Sub
 

@@ -236,6 +236,8 @@ Module MenuSupport
         Catch Exp As Exception
             ' Returns Nothing when starting the process throws.
             Return Nothing
+        Finally
+            myapp.Dispose()
         End Try
     End Function
 

@@ -101,6 +101,7 @@ Imports Microsoft.Win32
             RegistrySupport.SetKeyValue(regKey, "xml2ucdbIniFilePath", AddInGlobalVariables.Customizedxml2ucdbIniFilePath, RegistryValueKind.String)
             RegistrySupport.SetKeyValue(regKey, "RuleSyntax", AddInGlobalVariables.RuleSyntax, RegistryValueKind.DWord)
             RegistrySupport.SetKeyValue(regKey, "AddOptions", AddInGlobalVariables.xml2ucdbAddOptions, RegistryValueKind.String)
+            RegistrySupport.CloseRegKey(regKey)
             AddInManagment.UpdateSettingsVar()
             Me.Close()
         Catch ex As Exception
