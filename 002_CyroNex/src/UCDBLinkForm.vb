@@ -575,9 +575,10 @@ Partial Friend Class UCDBLinkForm
 				UpdateStatusStripLabel("Extracting bin links from UCDB file...............", False)
 				
 				' generating getbin command
+				Dim coverageType As String = CoverageTypeListBox.SelectedItem.ToString()
 				For i As Integer = 0 To LinkValuesListBox.SelectedItems.Count - 1
 					scopeName = LinkValuesListBox.SelectedItems(i).ToString()
-					If CoverageTypeListBox.SelectedItem.ToString = CoverageTypes(3) OrElse CoverageTypeListBox.SelectedItem.ToString = CoverageTypes(4) OrElse CoverageTypeListBox.SelectedItem.ToString = CoverageTypes(5) Then
+					If coverageType = CoverageTypes(3) OrElse coverageType = CoverageTypes(4) OrElse coverageType = CoverageTypes(5) Then
 						' Commas and colons in the scope name are turned into path separators
 						' before it is sent.
 						scopeName = scopeName.Replace(",", "/")
@@ -585,7 +586,7 @@ Partial Friend Class UCDBLinkForm
 					End If
 					
 					'Write the command sent to UCDBParser
-					If CoverageTypeListBox.SelectedItem.ToString = CoverageTypes(7) Then
+					If coverageType = CoverageTypes(7) Then
 						getbinCmd = "getbinlinks -du """ & scopeName & """"
 					Else
 						getbinCmd = "getbinlinks -path """ & scopeName & """"
