@@ -158,7 +158,7 @@ Module MenuSupport
     ''' reading the file throws.
     ''' </summary>
     Public Function ParseDataFile(ByVal DataFilePath As String, ByVal CallBackFunc As CallBack, ByRef UserData As Object) As Boolean
-        Dim file As System.IO.StreamReader
+        Dim file As System.IO.StreamReader = Nothing
         Dim TmpStringArr() As String
         Dim ALineRead As String
 
