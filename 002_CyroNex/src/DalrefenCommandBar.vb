@@ -133,21 +133,21 @@ Module DalrefenCommandBar
 
         If Not ExcelApplication.CommandBars("Dalrefen Toolbar") Is Nothing Then
 
-            ' Each button is enabled by its own bit of ButtonsEnableFalg, bits 11 to 20 (2048 to
-            ' 1048576). For example, a flag of 10240 (2048 + 8192) enables only Insert Section and
+            ' Each button is enabled by its own bit of ButtonsEnableFalg, bits 11 to 20. For
+            ' example, InsertSectionButton + DeleteSectionButton enables only Insert Section and
             ' Delete Section.
-            Call GeneralSupportFunctions.SetCommandBarButtonEnabledValue(InsertSectionButton, (ButtonsEnableFalg And 2048) <> 0)
-            Call GeneralSupportFunctions.SetCommandBarButtonEnabledValue(InsertSubSectionButton, (ButtonsEnableFalg And 4096) <> 0)
-            Call GeneralSupportFunctions.SetCommandBarButtonEnabledValue(DeleteSectionButton, (ButtonsEnableFalg And 8192) <> 0)
-            Call GeneralSupportFunctions.SetCommandBarButtonEnabledValue(InsertColumnButton, (ButtonsEnableFalg And 65536) <> 0)
-            Call GeneralSupportFunctions.SetCommandBarButtonEnabledValue(DeleteColumnButton, (ButtonsEnableFalg And 131072) <> 0)
-            Call GeneralSupportFunctions.SetCommandBarButtonEnabledValue(AddNewTabButton, (ButtonsEnableFalg And 262144) <> 0)
-            Call GeneralSupportFunctions.SetCommandBarButtonEnabledValue(AddLinkEntryButton, (ButtonsEnableFalg And 524288) <> 0)
-            ' The Move Up and Move Down bits (16384, 32768) sit between Delete Section and Insert
-            ' Column, so the bit order does not follow the toolbar order.
-            Call GeneralSupportFunctions.SetCommandBarButtonEnabledValue(MoveSectionUpButton, (ButtonsEnableFalg And 16384) <> 0)
-            Call GeneralSupportFunctions.SetCommandBarButtonEnabledValue(MoveSectionDownButton, (ButtonsEnableFalg And 32768) <> 0)
-            Call GeneralSupportFunctions.SetCommandBarButtonEnabledValue(FormatTPButton, (ButtonsEnableFalg And 1048576) <> 0)
+            Call GeneralSupportFunctions.SetCommandBarButtonEnabledValue(InsertSectionButton, (ButtonsEnableFalg And ButtonEnableMask.InsertSectionButton) <> 0)
+            Call GeneralSupportFunctions.SetCommandBarButtonEnabledValue(InsertSubSectionButton, (ButtonsEnableFalg And ButtonEnableMask.InsertSubSectionButton) <> 0)
+            Call GeneralSupportFunctions.SetCommandBarButtonEnabledValue(DeleteSectionButton, (ButtonsEnableFalg And ButtonEnableMask.DeleteSectionButton) <> 0)
+            Call GeneralSupportFunctions.SetCommandBarButtonEnabledValue(InsertColumnButton, (ButtonsEnableFalg And ButtonEnableMask.InsertUserColumnButton) <> 0)
+            Call GeneralSupportFunctions.SetCommandBarButtonEnabledValue(DeleteColumnButton, (ButtonsEnableFalg And ButtonEnableMask.DeleteUserColumnButton) <> 0)
+            Call GeneralSupportFunctions.SetCommandBarButtonEnabledValue(AddNewTabButton, (ButtonsEnableFalg And ButtonEnableMask.AddTabButton) <> 0)
+            Call GeneralSupportFunctions.SetCommandBarButtonEnabledValue(AddLinkEntryButton, (ButtonsEnableFalg And ButtonEnableMask.AddLinkButton) <> 0)
+            ' The Move Up and Move Down bits sit between Delete Section and Insert Column, so the
+            ' bit order does not follow the toolbar order.
+            Call GeneralSupportFunctions.SetCommandBarButtonEnabledValue(MoveSectionUpButton, (ButtonsEnableFalg And ButtonEnableMask.SectionUpButton) <> 0)
+            Call GeneralSupportFunctions.SetCommandBarButtonEnabledValue(MoveSectionDownButton, (ButtonsEnableFalg And ButtonEnableMask.SectionDownButton) <> 0)
+            Call GeneralSupportFunctions.SetCommandBarButtonEnabledValue(FormatTPButton, (ButtonsEnableFalg And ButtonEnableMask.FormatTestplanButton) <> 0)
 
         End If
 

@@ -218,23 +218,22 @@ Module DalrefenMenu
         If (ExcelApplication.CommandBars.Item("Dalrefen Toolbar") IsNot Nothing) Then
             ' Each button owns one bit of ButtonsEnableFalg, and a nonzero masked result enables
             ' it. The bit, not the call order, decides which button a flag controls. For example,
-            ' &H603 enables New (&H1), From TestPlan UCDB (&H2), Help (&H200) and Settings
-            ' (&H400), and disables all the others.
-            SetCommandBarButtonEnabledValue(ExportToXMLButton, CBool(ButtonsEnableFalg And &H4))
-            SetCommandBarButtonEnabledValue(ExportToUCDBButton, CBool(ButtonsEnableFalg And &H8))
-            ' New testplan and From TestPlan UCDB use the two lowest bits, &H1 and &H2, even
-            ' though their calls come after the export buttons.
-            SetCommandBarButtonEnabledValue(CreateNewTestPlanButton, CBool(ButtonsEnableFalg And &H1))
-            SetCommandBarButtonEnabledValue(CreateTestPlanFromUCDBButton, CBool(ButtonsEnableFalg And &H2))
-            SetCommandBarButtonEnabledValue(AnnotateCoverageButton, CBool(ButtonsEnableFalg And &H10))
-            SetCommandBarButtonEnabledValue(RemoveCoverageButton, CBool(ButtonsEnableFalg And &H20))
-            SetCommandBarButtonEnabledValue(CreateUCDBLinksButton, CBool(ButtonsEnableFalg And &H40))
-            SetCommandBarButtonEnabledValue(RemoveUCDBLinksButton, CBool(ButtonsEnableFalg And &H80))
-            SetCommandBarButtonEnabledValue(ValidateTestPlanButton, CBool(ButtonsEnableFalg And &H100))
-            ' Help and Settings have their own bits, &H200 and &H400, so even they can be
-            ' disabled. A new button would need the next free bit, &H800.
-            SetCommandBarButtonEnabledValue(DalrefenHelpButton, CBool(ButtonsEnableFalg And &H200))
-            SetCommandBarButtonEnabledValue(DalrefenSettingsButton, CBool(ButtonsEnableFalg And &H400))
+            ' &H603 enables New, From TestPlan UCDB, Help and Settings, and disables all the
+            ' others.
+            SetCommandBarButtonEnabledValue(ExportToXMLButton, CBool(ButtonsEnableFalg And ButtonEnableMask.toXMLButton))
+            SetCommandBarButtonEnabledValue(ExportToUCDBButton, CBool(ButtonsEnableFalg And ButtonEnableMask.toUCDBButton))
+            ' New testplan and From TestPlan UCDB use the two lowest bits, even though their calls
+            ' come after the export buttons.
+            SetCommandBarButtonEnabledValue(CreateNewTestPlanButton, CBool(ButtonsEnableFalg And ButtonEnableMask.NewTPButton))
+            SetCommandBarButtonEnabledValue(CreateTestPlanFromUCDBButton, CBool(ButtonsEnableFalg And ButtonEnableMask.FromTPUCDBButton))
+            SetCommandBarButtonEnabledValue(AnnotateCoverageButton, CBool(ButtonsEnableFalg And ButtonEnableMask.AnnotateButton))
+            SetCommandBarButtonEnabledValue(RemoveCoverageButton, CBool(ButtonsEnableFalg And ButtonEnableMask.RemoveButton))
+            SetCommandBarButtonEnabledValue(CreateUCDBLinksButton, CBool(ButtonsEnableFalg And ButtonEnableMask.CreateLinkButton))
+            SetCommandBarButtonEnabledValue(RemoveUCDBLinksButton, CBool(ButtonsEnableFalg And ButtonEnableMask.RemoveLinkButton))
+            SetCommandBarButtonEnabledValue(ValidateTestPlanButton, CBool(ButtonsEnableFalg And ButtonEnableMask.ValidateButton))
+            ' Help and Settings have their own bits, so even they can be disabled.
+            SetCommandBarButtonEnabledValue(DalrefenHelpButton, CBool(ButtonsEnableFalg And ButtonEnableMask.HelpButton))
+            SetCommandBarButtonEnabledValue(DalrefenSettingsButton, CBool(ButtonsEnableFalg And ButtonEnableMask.SettingsButton))
         End If
     End Sub
 #End Region

@@ -162,22 +162,22 @@ Module GeneralSupportFunctions
                 ButtonsEnableFalg = &H1C07FF ' Dummy Entry that is disabled only if no Bin or sheet is not selected
                 ' Add Testplan Option
                 If (SelectedRow = TPStartRow) Then
-                    ButtonsEnableFalg = ButtonsEnableFalg + &H800 ' Add Section
+                    ButtonsEnableFalg = ButtonsEnableFalg + ButtonEnableMask.InsertSectionButton ' Add Section
                 ElseIf (SelectedRow > TPStartRow And SelectedRow <= TPLastRow) Then
                     ' Validate / Validate Adjust / Add Row / Add Column / Multi Rows / Cols / Modify Col / Modify Col type
                     ButtonsEnableFalg = ButtonsEnableFalg + &HD800
                 End If
                 ' Valid Coverage Col Vars
                 If (SelectedColumn >= TPStartColumn And SelectedColumn <= TPLastColumn) Then
-                    ButtonsEnableFalg = ButtonsEnableFalg + &H10000      ' Modify Column Name/Type
+                    ButtonsEnableFalg = ButtonsEnableFalg + ButtonEnableMask.InsertUserColumnButton      ' Modify Column Name/Type
                 End If
 
                 If SelectedRows IsNot Nothing Then ' Multiple Rows Selected
-                    ButtonsEnableFalg = ButtonsEnableFalg + &H2000      ' Move Row/Section Up / Down / Delete Rows or Sections (Enabled the same way)
+                    ButtonsEnableFalg = ButtonsEnableFalg + ButtonEnableMask.DeleteSectionButton      ' Move Row/Section Up / Down / Delete Rows or Sections (Enabled the same way)
                 End If
 
                 If SelectedColumns IsNot Nothing Then ' Multiple Columns Selected
-                    ButtonsEnableFalg = ButtonsEnableFalg + &H20000      ' Delete Column
+                    ButtonsEnableFalg = ButtonsEnableFalg + ButtonEnableMask.DeleteUserColumnButton      ' Delete Column
                 End If
 
             Else
