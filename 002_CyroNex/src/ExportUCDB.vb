@@ -64,8 +64,8 @@ Module ExportUCDB
             xml2ucdbVer.Contains("10.4") Then
 
             'If the option is set to Autocounting for goals, then use covitem
-            If ((Settings And 32) <> 0) Then
-                ' Bit 32 of Settings turns on autocounting for goals.
+            If ((Settings And SettingsMask.CreateCovItem) <> 0) Then
+                ' The CreateCovItem bit of Settings turns on autocounting for goals.
                 Options &= " -createcovitem"
             End If
 
@@ -108,9 +108,9 @@ Module ExportUCDB
 
         'Set the testplan title if testplan title is defined and the option of adding the testplan title to the main ucdb is enabled
         If Not (String.IsNullOrEmpty(TestplanTitle)) AndAlso _
-            (Settings And 64) <> 0 Then
+            (Settings And SettingsMask.TpTitleSpreadsheet) <> 0 Then
 
-            ' A custom title needs both a non-empty TestplanTitle and bit 64 of Settings;
+            ' A custom title needs both a non-empty TestplanTitle and the TpTitleSpreadsheet bit;
             ' otherwise the title is the word Testplan.
             Options = Options & " -title """ & TestplanTitle & """"
         Else

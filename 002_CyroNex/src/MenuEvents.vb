@@ -355,8 +355,8 @@ Module MenuEvents
 
     Sub ValidateTestPlanEvent()
         Try
-            ' Bit 0 of Settings selects interactive validation.
-            If ((Settings And 1) <> 0) Then
+            ' The InteractiveValidation bit of Settings selects interactive validation.
+            If ((Settings And SettingsMask.InteractiveValidation) <> 0) Then
                 Call ValidateInterActive(GetActiveSheetName())
             Else
                 Call ValidateNonInterActive(GetActiveSheetName())

@@ -26,18 +26,19 @@ Imports Microsoft.Win32
     Private Sub SettingsEditorForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
 
-            ' Bit 1 chooses between the two radio buttons, so exactly one of them ends up checked.
-            If ((AddInGlobalVariables.Settings And 1) <> 0) Then
+            ' The InteractiveValidation bit chooses between the two radio buttons, so exactly one of
+            ' them ends up checked.
+            If ((AddInGlobalVariables.Settings And SettingsMask.InteractiveValidation) <> 0) Then
                 InteractiveValidationRadioButton.Checked = True
             Else
                 NonInterActiveRadioButton.Checked = True
             End If
-            AssertionCoverageCheckBox.Checked = ((AddInGlobalVariables.Settings And 4) <> 0)
-            FunctionalCoverageCheckBox.Checked = ((AddInGlobalVariables.Settings And 8) <> 0)
-            CodeCoverageCheckBox.Checked = ((AddInGlobalVariables.Settings And 2) <> 0)
-            AutoSizeColumnCheckBox.Checked = ((AddInGlobalVariables.Settings And 16) <> 0)
-            CreateCoverageItemCheckBox.Checked = ((AddInGlobalVariables.Settings And 32) <> 0)
-            TpTitleCheckBox.Checked = ((AddInGlobalVariables.Settings And 64) <> 0)
+            AssertionCoverageCheckBox.Checked = ((AddInGlobalVariables.Settings And SettingsMask.AssertionCoverage) <> 0)
+            FunctionalCoverageCheckBox.Checked = ((AddInGlobalVariables.Settings And SettingsMask.FunctionalCoverage) <> 0)
+            CodeCoverageCheckBox.Checked = ((AddInGlobalVariables.Settings And SettingsMask.CodeCoverage) <> 0)
+            AutoSizeColumnCheckBox.Checked = ((AddInGlobalVariables.Settings And SettingsMask.AutoSizeColumn) <> 0)
+            CreateCoverageItemCheckBox.Checked = ((AddInGlobalVariables.Settings And SettingsMask.CreateCovItem) <> 0)
+            TpTitleCheckBox.Checked = ((AddInGlobalVariables.Settings And SettingsMask.TpTitleSpreadsheet) <> 0)
 
             XMLPathTextBox.Text = AddInGlobalVariables.ChildXMLFilesPath
             INIPathTextBox.Text = AddInGlobalVariables.Customizedxml2ucdbIniFilePath
@@ -57,29 +58,29 @@ Imports Microsoft.Win32
     Private Sub OkButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OkButton.Click
         Try
             ' Settings is rebuilt from zero, so each checked box adds its bit exactly once and +=
-            ' acts as a bitwise OR. The bit values must match the ones tested on load. For
+            ' acts as a bitwise OR. The bits are the SettingsMask ones tested on load. For
             ' example, interactive + functional + auto-size gives 1 + 8 + 16 = 25.
             AddInGlobalVariables.Settings = 0
             If InteractiveValidationRadioButton.Checked Then
-                AddInGlobalVariables.Settings += 1
+                AddInGlobalVariables.Settings += SettingsMask.InteractiveValidation
             End If
             If AssertionCoverageCheckBox.Checked Then
-                AddInGlobalVariables.Settings += 4
+                AddInGlobalVariables.Settings += SettingsMask.AssertionCoverage
             End If
             If FunctionalCoverageCheckBox.Checked Then
-                AddInGlobalVariables.Settings += 8
+                AddInGlobalVariables.Settings += SettingsMask.FunctionalCoverage
             End If
             If CodeCoverageCheckBox.Checked Then
-                AddInGlobalVariables.Settings += 2
+                AddInGlobalVariables.Settings += SettingsMask.CodeCoverage
             End If
             If AutoSizeColumnCheckBox.Checked Then
-                AddInGlobalVariables.Settings += 16
+                AddInGlobalVariables.Settings += SettingsMask.AutoSizeColumn
             End If
             If CreateCoverageItemCheckBox.Checked Then
-                AddInGlobalVariables.Settings += 32
+                AddInGlobalVariables.Settings += SettingsMask.CreateCovItem
             End If
             If TpTitleCheckBox.Checked Then
-                AddInGlobalVariables.Settings += 64
+                AddInGlobalVariables.Settings += SettingsMask.TpTitleSpreadsheet
             End If
             ' The index is saved rather than the text, so the order of the combo items ("10.2" at
             ' 0, "10.3" at 1) is part of the stored format.

@@ -763,7 +763,7 @@ Friend Module TPValidate
                 ' Check for settings form to see if interactive validation is set or not
                 ' If Interactive validation set then show the report form
                 ' otherwise print the report to a file
-                If Settings And 1 Then
+                If Settings And SettingsMask.InteractiveValidation Then
                     ' The user has checked the interactive validation flag in Settings.
                     Dim ValidationForm As New ValidationReportForm(Log, SheetName)
                     ValidationForm.Show()

@@ -204,8 +204,8 @@ Module TestplanSupport
         Dim Column As Integer
         Dim AutoWidth As Boolean
 
-        ' Bit 16 of Settings turns on automatic column widths.
-        AutoWidth = (AddInGlobalVariables.Settings And 16) > 0
+        ' The AutoSizeColumn bit of Settings turns on automatic column widths.
+        AutoWidth = (AddInGlobalVariables.Settings And SettingsMask.AutoSizeColumn) > 0
 
         ' GetColumnString maps 1 to "A", 26 to "Z" and 27 to "AA".
         FirstColumnLetter = GetColumnString(AddInGlobalVariables.TPStartColumn)
