@@ -325,9 +325,9 @@ FinishSheetProcessing:
         ' value set and bold cleared.
         For ColNum As Integer = TPStartColumn + 2 To TPLastColumn
             If (ColNum = WeightColNum) Then
-                SetCellValue(SheetName, newRowLoc, ColNum, "1")
+                SetCellValue(SheetName, newRowLoc, ColNum, CStr(DefaultWeightValues))
             ElseIf (ColNum = GoalColNum) Then
-                SetCellValue(SheetName, newRowLoc, ColNum, "100")
+                SetCellValue(SheetName, newRowLoc, ColNum, CStr(DefaultGoalValues))
             Else
                 SetCellValue(SheetName, newRowLoc, ColNum, "")
             End If

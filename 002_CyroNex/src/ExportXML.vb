@@ -77,9 +77,9 @@ Module ExportXML
             If CellValue = "" Then
                 If ColIndex = WeightColumnPos Then
                     ' These defaults match the sample rows, which use weight 1 and goal 100.
-                    CellValue = CStr(1.0)
+                    CellValue = CStr(DefaultWeightValues)
                 ElseIf ColIndex = GoalColumnPos Then
-                    CellValue = CStr(100.0)
+                    CellValue = CStr(DefaultGoalValues)
                 End If
             End If
 

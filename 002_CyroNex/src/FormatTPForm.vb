@@ -246,11 +246,11 @@ Friend Class FormatTPForm
                 If (GoalColumn > 0) AndAlso (String.IsNullOrEmpty(ExcelObjectsHandlers.GetCellValue(ActiveSheet, Row, GoalColumn))) Then
                     ' Only empty cells get defaults (goal 100, weight 1), so existing values are
                     ' kept.
-                    ExcelObjectsHandlers.SetCellValue(ActiveSheet, Row, GoalColumn, "100")
+                    ExcelObjectsHandlers.SetCellValue(ActiveSheet, Row, GoalColumn, CStr(AddInGlobalVariables.DefaultGoalValues))
                 End If
                 'Add default weight number.
                 If (WeightColumn > 0) AndAlso (String.IsNullOrEmpty(ExcelObjectsHandlers.GetCellValue(ActiveSheet, Row, WeightColumn))) Then
-                    ExcelObjectsHandlers.SetCellValue(ActiveSheet, Row, WeightColumn, "1")
+                    ExcelObjectsHandlers.SetCellValue(ActiveSheet, Row, WeightColumn, CStr(AddInGlobalVariables.DefaultWeightValues))
                 End If
             Next
 

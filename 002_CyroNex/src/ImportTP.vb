@@ -258,9 +258,9 @@ Module ImportTP
                 CallBackData.FirstRow = True
                 CallBackData.SheetName = ImportTPForm.TestPlanName
                 CallBackData.NumberOfColumns = -1
-                ' Row 3, column 2 is the same origin that CreateNewTestPlan uses for new plans.
-                CallBackData.RowIndex = 3
-                CallBackData.StartColumnIndex = 2
+                ' B3 is the same origin that CreateNewTestPlan uses for new plans.
+                CallBackData.RowIndex = DefaultStartRow
+                CallBackData.StartColumnIndex = DefaultStartColumn
                 ' -1 marks a column that was not found in the header line.
                 CallBackData.LinkColumnPos = -1
                 CallBackData.TypeColumnPos = -1

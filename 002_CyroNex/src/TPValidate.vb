@@ -51,11 +51,11 @@ Friend Module TPValidate
             End If
 
             If WeightColNum <> -1 Then
-                CheckWeightOrGoalValue(Row, WeightColNum, SheetName, "Weight", 1D, Log)
+                CheckWeightOrGoalValue(Row, WeightColNum, SheetName, "Weight", DefaultWeightValues, Log)
             End If
 
             If GoalColNum <> -1 Then
-                CheckWeightOrGoalValue(Row, GoalColNum, SheetName, "Goal", 100D, Log)
+                CheckWeightOrGoalValue(Row, GoalColNum, SheetName, "Goal", DefaultGoalValues, Log)
             End If
 
         Next Row

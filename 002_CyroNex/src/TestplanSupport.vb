@@ -34,9 +34,9 @@ Module TestplanSupport
             End If
         Else
             'First try a standard location, this is most likely to work
-            If IsValidTPStart(3, 2, SheetName) Then
-                StartRow = 3
-                StartColumn = 2
+            If IsValidTPStart(DefaultStartRow, DefaultStartColumn, SheetName) Then
+                StartRow = DefaultStartRow
+                StartColumn = DefaultStartColumn
                 Return True
             End If
         End If
@@ -433,14 +433,14 @@ Module TestplanSupport
         Dim FirstVal As String
         Dim DummyVal As Integer
         Dim Col As Integer
-        If ExcelObjectsHandlers.SheetExists("_LINK_DETAILS") Then
-            FirstVal = ExcelObjectsHandlers.GetCellValue("_LINK_DETAILS", 1, 2)
+        If ExcelObjectsHandlers.SheetExists(LinkDetailsSheetName) Then
+            FirstVal = ExcelObjectsHandlers.GetCellValue(LinkDetailsSheetName, 1, TabNumColumn)
             If Not String.IsNullOrEmpty(FirstVal) Then
                 ' The shift moves the old columns to D onward and leaves column 2 blank, so a
                 ' later call finds nothing to fix and inserts no more columns.
                 If Not Integer.TryParse(FirstVal, DummyVal) Then
                     For Col = 1 To 3
-                        ExcelObjectsHandlers.InsertColumn("_LINK_DETAILS", 1)
+                        ExcelObjectsHandlers.InsertColumn(LinkDetailsSheetName, 1)
                     Next
                 End If
             End If

@@ -41,10 +41,10 @@ Module createTP
                         Call SetCellValue(SheetName, InsertionRow, ColumnIndex, SectionTitle)
 
                     Case "goal"
-                        Call SetCellValue(SheetName, InsertionRow, ColumnIndex, "100")
+                        Call SetCellValue(SheetName, InsertionRow, ColumnIndex, CStr(DefaultGoalValues))
 
                     Case "weight"
-                        Call SetCellValue(SheetName, InsertionRow, ColumnIndex, "1")
+                        Call SetCellValue(SheetName, InsertionRow, ColumnIndex, CStr(DefaultWeightValues))
                 End Select
             End If
 
@@ -87,8 +87,8 @@ Module createTP
 
         ' The helpers below read these globals, so they must be set before CreateTitleRow runs;
         ' together they put the title row at cell B3.
-        TPStartRow = 3
-        TPStartColumn = 2
+        TPStartRow = DefaultStartRow
+        TPStartColumn = DefaultStartColumn
 
         'Create title row
         Call CreateTitleRow(CreateTPForm.TestPlanSheetName, CreateTPForm.ColumnsNames)
