@@ -28,7 +28,7 @@ Module DalrefenCommandBar
         Dim ttt As CommandBar
         ' The toolbar is looked up by name, so it must be created under exactly this name before
         ' this runs.
-        ttt = ExcelApplication.CommandBars("Dalrefen Toolbar")
+        ttt = ExcelApplication.CommandBars(DalrefenCommandBarName)
 
         ' Buttons appear in the order they are added, so reordering these blocks reorders the
         ' toolbar. Every button gets the same 30 x 30 icon-only layout.
@@ -131,7 +131,7 @@ Module DalrefenCommandBar
     ''' </summary>
     Public Sub UpdateDalrefenEditorButtonsEnable()
 
-        If Not ExcelApplication.CommandBars("Dalrefen Toolbar") Is Nothing Then
+        If Not ExcelApplication.CommandBars(DalrefenCommandBarName) Is Nothing Then
 
             ' Each button is enabled by its own bit of ButtonsEnableFalg, bits 11 to 20. For
             ' example, InsertSectionButton + DeleteSectionButton enables only Insert Section and

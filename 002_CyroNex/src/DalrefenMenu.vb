@@ -101,17 +101,17 @@ Module DalrefenMenu
         Dim DalrefenMainMenu As CommandBarPopup
 
         ' Add Dalrefen Main Variable Menu.
-        DalrefenMainMenu = CType(ExcelApplication.CommandBars.Item("Worksheet Menu Bar").Controls.Add( _
+        DalrefenMainMenu = CType(ExcelApplication.CommandBars.Item(WorksheetMenuBarName).Controls.Add( _
             Type:=MsoControlType.msoControlPopup), CommandBarPopup)
         With DalrefenMainMenu
             ' The ampersand marks the next letter as the menu's keyboard access key, so this menu
             ' is reached with V.
-            .Caption = "Dalrefen&VM"
+            .Caption = DalrefenMenuName
             .TooltipText = "Dalrefen Testplan Tracking Utility Menu."
             ' The size is copied from the "Dalrefen Toolbar" command bar, so that toolbar must
             ' already exist when this menu is built.
-            .Height = ExcelApplication.CommandBars("Dalrefen Toolbar").Height
-            .Width = ExcelApplication.CommandBars("Dalrefen Toolbar").Width
+            .Height = ExcelApplication.CommandBars(DalrefenCommandBarName).Height
+            .Width = ExcelApplication.CommandBars(DalrefenCommandBarName).Width
         End With
         ' Add Create TP Variable Menu.
         CreateTPMenu = CType(DalrefenMainMenu.Controls.Add(Type:=MsoControlType.msoControlPopup), CommandBarPopup)
@@ -215,7 +215,7 @@ Module DalrefenMenu
     Public Sub UpdateDalrefenMenuButtonsEnable()
         ' Buttons change state only when the "Dalrefen Toolbar" lookup returns an object.
         ' AddDalrefenMenu must have run first, otherwise the button fields are still Nothing.
-        If (ExcelApplication.CommandBars.Item("Dalrefen Toolbar") IsNot Nothing) Then
+        If (ExcelApplication.CommandBars.Item(DalrefenCommandBarName) IsNot Nothing) Then
             ' Each button owns one bit of ButtonsEnableFalg, and a nonzero masked result enables
             ' it. The bit, not the call order, decides which button a flag controls. For example,
             ' &H603 enables New, From TestPlan UCDB, Help and Settings, and disables all the

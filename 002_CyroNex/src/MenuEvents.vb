@@ -153,7 +153,7 @@ Module MenuEvents
             If (NewestVer <> DefaultUCDBVer) Then
                 DefaultUCDBVer = NewestVer
                 Dim RootKey As RegistryKey = OpenDalrefenAddInReg(True)
-                SetKeyValue(RootKey, "DefaultUCDBVer", DefaultUCDBVer, RegistryValueKind.DWord)
+                SetKeyValue(RootKey, DefaultUCDBVerValueName, DefaultUCDBVer, RegistryValueKind.DWord)
                 CloseRegKey(RootKey)
             End If
             If String.IsNullOrEmpty(UCDBFilePath) Then Exit Sub

@@ -639,7 +639,7 @@ Module TestplanSupport
     End Function
 
     Public Function GetRowString(ByVal RowNumber As Long) As String
-        If RowNumber < 1 Then Return "--"
+        If RowNumber < 1 Then Return InvalidRowOrColumn
         ' The number is converted to String implicitly.
         Return RowNumber
     End Function
@@ -649,7 +649,7 @@ Module TestplanSupport
         Dim Quotant As Integer
         Dim ColumnString As String
         ColumnString = Nothing
-        If ColumnNumber < 1 Then Return "--"
+        If ColumnNumber < 1 Then Return InvalidRowOrColumn
         ' Bijective base 26, subtracting one before each division because there is no zero
         ' letter: 28 gives "AB", 26 gives "Z", 702 gives "ZZ".
         Quotant = ColumnNumber

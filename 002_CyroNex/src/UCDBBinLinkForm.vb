@@ -96,11 +96,11 @@ Imports System.Threading
                     If Not String.IsNullOrEmpty(_LinkFilePath) AndAlso System.IO.File.Exists(_LinkFilePath) Then
                         FullFilePath = _LinkFilePath
                         TheFileReader = New StreamReader(FullFilePath)
-                        UpdateStatusStripLabel("Updating links in progress ...", False)
+                        UpdateStatusStripLabel(Update_Links_in_Progress, False)
                         iterateList = False
                         searching = True
                     Else
-                        UpdateStatusStripLabel("Couldn't find cache link files. Try to remove coverage link and relink your testplan.", False)
+                        UpdateStatusStripLabel(Cant_Find_Cache_File, False)
                     End If
                 End If
 
@@ -122,9 +122,9 @@ Imports System.Threading
                     End If
                     StrSearchText = SearchTextBox.Text
                     If String.IsNullOrEmpty(StrSearchText) Then
-                        UpdateStatusStripLabel("Updating links in progress ...", False)
+                        UpdateStatusStripLabel(Update_Links_in_Progress, False)
                     Else
-                        UpdateStatusStripLabel("Searching in progress ...", False)
+                        UpdateStatusStripLabel(Search_In_Progress, False)
                     End If
                     searching = True
                 End If
@@ -150,9 +150,9 @@ Imports System.Threading
                         ' not on every idle pass.
                         If searching Then
                             If BinLinkValuesListBox.Items.Count > 0 Then
-                                UpdateStatusStripLabel("Links Updated.", True)
+                                UpdateStatusStripLabel(Links_Updated, True)
                             Else
-                                UpdateStatusStripLabel("No Links Available for selected Type.", True)
+                                UpdateStatusStripLabel(No_Links_For_Selected_Type, True)
                             End If
                             searching = False
                         End If

@@ -109,13 +109,13 @@ Partial Friend Class UCDBLinkForm
 						PreviousFilePath = LinkFilePath
 						'Load the link associated to the selected coverage type in the listbox
 						LinkFileReader = New System.IO.StreamReader(PreviousFilePath)
-						UpdateStatusStripLabel("Updating links in progress ...", False)
+						UpdateStatusStripLabel(Update_Links_in_Progress, False)
 						FullUpdateRequired = False
 						' Marks that a final "updated" or "no links" message is still owed once
 						' the end of the file is reached.
 						FiltLinkFile = True 'Therad managing new file list box
 					Else
-						UpdateStatusStripLabel("Couldn't find cache link files. Try to remove coverage link and relink your testplan.", False)
+						UpdateStatusStripLabel(Cant_Find_Cache_File, False)
 					End If
 				End If
 				
@@ -141,9 +141,9 @@ Partial Friend Class UCDBLinkForm
 					End If
 					SearchFilter = SearchTextBox.Text
 					If String.IsNullOrEmpty(SearchFilter) Then
-						UpdateStatusStripLabel("Updating links in progress ...", False)
+						UpdateStatusStripLabel(Update_Links_in_Progress, False)
 					Else
-						UpdateStatusStripLabel("Searching in progress ...", False)
+						UpdateStatusStripLabel(Search_In_Progress, False)
 					End If
 					FiltLinkFile = True ' Therad managing new listbox filter
 				End If
@@ -156,7 +156,7 @@ Partial Friend Class UCDBLinkForm
 						LinkFileReader.DiscardBufferedData()
 					End If
 					FullPathRequired = FullPathCheckBox.Checked
-					UpdateStatusStripLabel("Updating links in progress ...", False)
+					UpdateStatusStripLabel(Update_Links_in_Progress, False)
 					FiltLinkFile = True ' Therad managing new listbox full path or short path
 				End If
 				
@@ -179,9 +179,9 @@ Partial Friend Class UCDBLinkForm
 						If LinkFileReader.EndOfStream Then
 							If FiltLinkFile Then ' If this is the first items
 								If LinkValuesListBox.Items.Count > 0 Then
-									UpdateStatusStripLabel("Links Updated.", True)
+									UpdateStatusStripLabel(Links_Updated, True)
 								Else
-									UpdateStatusStripLabel("No Links Available for selected Type.", True)
+									UpdateStatusStripLabel(No_Links_For_Selected_Type, True)
 								End If
 								FiltLinkFile = False 'Do not anymore
 							End If

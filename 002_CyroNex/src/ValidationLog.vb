@@ -75,7 +75,7 @@ Imports System.IO
         ErrWarnSeparatorDrawer = vbTab
 
         For Dummy As Integer = 1 To 20
-            ErrWarnSeparatorDrawer = ErrWarnSeparatorDrawer & "*"
+            ErrWarnSeparatorDrawer = ErrWarnSeparatorDrawer & ErrWarnLogSeparatorChar
         Next
     End Function
 

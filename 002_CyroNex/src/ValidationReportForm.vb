@@ -120,7 +120,7 @@ Partial Friend Class ValidationReportForm
     ''' </summary>
     Private Function GetRowFormGrid(ByVal CellValue As String) As Integer
         Try
-            If (CellValue <> "--") And (CellValue <> Nothing) Then
+            If (CellValue <> AddInGlobalVariables.InvalidRowOrColumn) And (CellValue <> Nothing) Then
                 Return CInt(Int(CellValue))
             Else
                 Return -1
