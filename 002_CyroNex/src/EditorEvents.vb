@@ -18,7 +18,7 @@ Module EditorEvents
                 Exit Sub
             End If
             'check is the insertion is done in row which is under subsection level
-            If GetCellValue(sheetName, SelectedRow, TPStartColumn) = "!" Then Exit Sub
+            If GetCellValue(sheetName, SelectedRow, TPStartColumn) = CommentChar Then Exit Sub
             AddSection(sheetName, SelectedRow)
 
         Catch ex As Exception
@@ -206,7 +206,7 @@ Module EditorEvents
             End If
 
             'check is the insertion is done in row which is under subsection level
-            If GetCellValue(sheetName, RowNum, TPStartColumn) = "!" Then Exit Sub
+            If GetCellValue(sheetName, RowNum, TPStartColumn) = CommentChar Then Exit Sub
 
             AddSubSection(GetActiveSheetName(), RowNum)
         Catch ex As Exception

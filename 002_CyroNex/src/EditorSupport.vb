@@ -125,7 +125,7 @@ Module EditorSupport
 
         For SelectItr As Integer = 0 To UBound(MarkedRows)
             ' DeleteSections removes exactly the rows whose number column reads d.
-            SetCellValue(SheetName, MarkedRows(SelectItr), TPStartColumn, "d")
+            SetCellValue(SheetName, MarkedRows(SelectItr), TPStartColumn, DeletionMark)
         Next SelectItr
 
     End Sub
@@ -272,7 +272,7 @@ FinishSheetProcessing:
 
 
             ' -------------- Do not process section deleted before -------------------
-            If (RowNum < TPStartRow) And (RowNum > TPLastRow) Or (SectionNum = "d") Then
+            If (RowNum < TPStartRow) And (RowNum > TPLastRow) Or (SectionNum = DeletionMark) Then
                 ' A row already set to d belonged to an earlier selection's subtree and was
                 ' renumbered with it.
                 Continue For
@@ -419,7 +419,7 @@ FinishSheetProcessing:
                 SectionNum = GetCellValue(SheetName, FirSectionLoc, TPStartColumn)
 
                 ' ------------- Do not change any section level for sections marked by !
-                While (SectionNum = "!")
+                While (SectionNum = CommentChar)
                     FirSectionLoc += 1
                     SectionNum = GetCellValue(SheetName, FirSectionLoc, TPStartColumn)
                 End While
@@ -464,7 +464,7 @@ FinishSheetProcessing:
 
         ' Now remove the sections marked as deleted by processing the sheet from the bottom to the top
         For RowItr As Long = TPLastRow To TPStartRow + 1 Step -1
-            If (GetCellValue(SheetName, RowItr, TPStartColumn) = "d") Then
+            If (GetCellValue(SheetName, RowItr, TPStartColumn) = DeletionMark) Then
                 DeleteRow(RowItr)
                 TPLastRow -= 1
             End If
@@ -555,12 +555,12 @@ FinishSheetProcessing:
                 For index As Integer = 0 To UBound(SelectedColumns)
                     ' The same column numbers are used in every plan, so the plans must share one
                     ' column layout.
-                    SetCellValue(SheetName, TPStartRow, SelectedColumns(index), "d")
+                    SetCellValue(SheetName, TPStartRow, SelectedColumns(index), DeletionMark)
                 Next index
 
                 ' -------------------- Remove all marked columns -------------
                 For ColNum As Integer = TPLastColumn To TPStartColumn Step -1
-                    If (GetCellValue(SheetName, TPStartRow, ColNum) = "d") Then
+                    If (GetCellValue(SheetName, TPStartRow, ColNum) = DeletionMark) Then
                         DeleteColumn(SheetName, ColNum)
                         TPLastColumn -= 1
                     End If

@@ -61,7 +61,7 @@ Module ExportXML
         Dim CellStr As String
         Dim RelativePath As String
         'check for a non-formatted line
-        If GetCellValue(SheetName, RowLoc, TPStartColumn) = "!" Then
+        If GetCellValue(SheetName, RowLoc, TPStartColumn) = CommentChar Then
             'It is not a formatted line so skip it
             Exit Sub
         End If

@@ -237,7 +237,7 @@ Friend Class FormatTPForm
                 If String.IsNullOrEmpty(FieldName) = True Then
                     ' An empty first-column cell gets "!". A filled one is prefixed with an
                     ' apostrophe so Excel stores it as text, e.g. "1.10" is not turned into 1.1.
-                    ExcelObjectsHandlers.SetCellValue(ActiveSheet, Row, AddInGlobalVariables.TPStartColumn, "!")
+                    ExcelObjectsHandlers.SetCellValue(ActiveSheet, Row, AddInGlobalVariables.TPStartColumn, AddInGlobalVariables.CommentChar)
                 Else
                     ExcelObjectsHandlers.SetCellValue(ActiveSheet, Row, AddInGlobalVariables.TPStartColumn, _
                                                       "'" & FieldName)

@@ -230,7 +230,7 @@ Module GUISupport
                 NextRowNumber = RowNumberLong + 1
                 ' Rows whose cell here holds "!" are skipped, so the selection moves to the next
                 ' row without that marker.
-                Do While (GetCellValue(SheetName, NextRowNumber, TPStartColumn) = "!")
+                Do While (GetCellValue(SheetName, NextRowNumber, TPStartColumn) = CommentChar)
                     NextRowNumber = NextRowNumber + 1
                 Loop
                 SelectCell(SheetName, NextRowNumber, LinkColumnNumber)

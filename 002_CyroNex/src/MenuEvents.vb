@@ -68,7 +68,7 @@ Module MenuEvents
                     CurentRow = TPStartRow + 1
                 End If
                 CurentTestName = GetCellValue(CurentTP, CurentRow, TPStartColumn)
-            Loop While CurentTestName = "!" OrElse CurentTestName <> CellsValues(0)
+            Loop While CurentTestName = CommentChar OrElse CurentTestName <> CellsValues(0)
             If (CurentTestName = CellsValues(0)) Then
                 CBData.CurrentSheet = CurentTP
                 CBData.RowIndex = CurentRow

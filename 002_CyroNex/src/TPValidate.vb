@@ -73,7 +73,7 @@ Friend Module TPValidate
         ' This also indicated that line should be ignored
         ' Therefore skipping this line
         Dim FirstCellValue As String = GetCellValue(SheetName, RowPosition, TPStartColumn)
-        If FirstCellValue = "!" Then
+        If FirstCellValue = CommentChar Then
             Exit Sub
         End If
 
@@ -471,7 +471,7 @@ Friend Module TPValidate
 
             If Not IsSectionNumber(CurrSectionNum) Then
 
-                If Not CurrSectionNum = "!" Then
+                If Not CurrSectionNum = CommentChar Then
                     'Section levels cannot jump directly from 2 to 1 to 1.x
                     'SectionNum jumps allowed:
                     'If PreviousSectionNum = 1 And CurrSectionNum = 1.1.1 then NOT ok

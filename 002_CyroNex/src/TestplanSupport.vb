@@ -376,7 +376,7 @@ Module TestplanSupport
     ''' like "", "1..2", ".1", "1." or anything holding other characters fails.
     ''' </summary>
     Public Function IsSectionNumber(ByRef SectionNum As String) As Boolean
-        If String.IsNullOrEmpty(SectionNum) Or SectionNum = "d" Or SectionNum = "!" Then
+        If String.IsNullOrEmpty(SectionNum) Or SectionNum = DeletionMark Or SectionNum = CommentChar Then
             Return False
 
         End If
