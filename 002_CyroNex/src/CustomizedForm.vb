@@ -6,16 +6,16 @@ Partial Public Class CustomizedForm
 
     Public Delegate Sub OnCloseFuncDelegate()
 
-    Private Shared NoFormShown As Boolean = False
+    Private Shared AnyFormShown As Boolean = False
     Private Shared ShownFormsCount As Integer = 0
     Private Shared CallOnCloseFunc As OnCloseFuncDelegate = Nothing
 
     ''' <summary>
     ''' Runs on Load, so a form counts once loaded, before it is shown.
     ''' </summary>
-    Private Sub CustomizedForm_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub CustomizedForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         ShownFormsCount = ShownFormsCount + 1
-        NoFormShown = True
+        AnyFormShown = True
     End Sub
 
     Private Sub CustomizedForm_FormClosed(ByVal sender As Object, ByVal e As System.EventArgs) _
@@ -24,7 +24,7 @@ Partial Public Class CustomizedForm
         ' The callback fires only when the last counted form closes; the count is shared by all
         ' instances.
         If ShownFormsCount = 0 Then
-            NoFormShown = False
+            AnyFormShown = False
 
             If Not IsNothing(CallOnCloseFunc) Then
                 CallOnCloseFunc()
@@ -44,7 +44,7 @@ Partial Public Class CustomizedForm
     End Sub
 
     Public Shared Function IsThereShownForms() As Boolean
-        Return (NoFormShown)
+        Return (AnyFormShown)
     End Function
 
 End Class

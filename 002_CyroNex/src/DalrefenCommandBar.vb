@@ -25,14 +25,14 @@ Module DalrefenCommandBar
     ''' </summary>
     Public Sub AddDalrefenEditorButtons()
 
-        Dim ttt As CommandBar
+        Dim DalrefenToolbar As CommandBar
         ' The toolbar is looked up by name, so it must be created under exactly this name before
         ' this runs.
-        ttt = ExcelApplication.CommandBars(DalrefenCommandBarName)
+        DalrefenToolbar = ExcelApplication.CommandBars(DalrefenCommandBarName)
 
         ' Buttons appear in the order they are added, so reordering these blocks reorders the
         ' toolbar. Every button gets the same 30 x 30 icon-only layout.
-        InsertSectionButton = ttt.Controls.Add(Type:=MsoControlType.msoControlButton)
+        InsertSectionButton = DalrefenToolbar.Controls.Add(Type:=MsoControlType.msoControlButton)
         With InsertSectionButton
             .FaceId = 598
             .TooltipText = "Insert Section"
@@ -41,7 +41,7 @@ Module DalrefenCommandBar
             .Style = MsoButtonStyle.msoButtonIcon
         End With
 
-        InsertSubSectionButton = ttt.Controls.Add(Type:=MsoControlType.msoControlButton)
+        InsertSubSectionButton = DalrefenToolbar.Controls.Add(Type:=MsoControlType.msoControlButton)
         With InsertSubSectionButton
             .FaceId = 600
             .TooltipText = "Insert Sub-Section"
@@ -50,7 +50,7 @@ Module DalrefenCommandBar
             .Style = MsoButtonStyle.msoButtonIcon
         End With
 
-        DeleteSectionButton = ttt.Controls.Add(Type:=MsoControlType.msoControlButton)
+        DeleteSectionButton = DalrefenToolbar.Controls.Add(Type:=MsoControlType.msoControlButton)
         With DeleteSectionButton
             .FaceId = 536
             .TooltipText = "Delete Section"
@@ -59,7 +59,7 @@ Module DalrefenCommandBar
             .Style = MsoButtonStyle.msoButtonIcon
         End With
 
-        InsertColumnButton = ttt.Controls.Add(Type:=MsoControlType.msoControlButton)
+        InsertColumnButton = DalrefenToolbar.Controls.Add(Type:=MsoControlType.msoControlButton)
         With InsertColumnButton
             .FaceId = 2162
             .TooltipText = "Insert Column"
@@ -68,7 +68,7 @@ Module DalrefenCommandBar
             .Style = MsoButtonStyle.msoButtonIcon
         End With
 
-        DeleteColumnButton = ttt.Controls.Add(Type:=MsoControlType.msoControlButton)
+        DeleteColumnButton = DalrefenToolbar.Controls.Add(Type:=MsoControlType.msoControlButton)
         With DeleteColumnButton
             .FaceId = 2166
             .TooltipText = "Remove Column"
@@ -77,7 +77,7 @@ Module DalrefenCommandBar
             .Style = MsoButtonStyle.msoButtonIcon
         End With
 
-        AddNewTabButton = ttt.Controls.Add(Type:=MsoControlType.msoControlButton)
+        AddNewTabButton = DalrefenToolbar.Controls.Add(Type:=MsoControlType.msoControlButton)
         With AddNewTabButton
             .FaceId = 1021
             .TooltipText = "Add New Tab"
@@ -86,7 +86,7 @@ Module DalrefenCommandBar
             .Style = MsoButtonStyle.msoButtonIcon
         End With
 
-        AddLinkEntryButton = ttt.Controls.Add(Type:=MsoControlType.msoControlButton)
+        AddLinkEntryButton = DalrefenToolbar.Controls.Add(Type:=MsoControlType.msoControlButton)
         With AddLinkEntryButton
             .FaceId = 3115
             .TooltipText = "Link Entry"
@@ -95,7 +95,7 @@ Module DalrefenCommandBar
             .Style = MsoButtonStyle.msoButtonIcon
         End With
 
-        MoveSectionUpButton = ttt.Controls.Add(Type:=MsoControlType.msoControlButton)
+        MoveSectionUpButton = DalrefenToolbar.Controls.Add(Type:=MsoControlType.msoControlButton)
         With MoveSectionUpButton
             .FaceId = 38
             .TooltipText = "Move Section Up"
@@ -104,7 +104,7 @@ Module DalrefenCommandBar
             .Style = MsoButtonStyle.msoButtonIcon
         End With
 
-        MoveSectionDownButton = ttt.Controls.Add(Type:=MsoControlType.msoControlButton)
+        MoveSectionDownButton = DalrefenToolbar.Controls.Add(Type:=MsoControlType.msoControlButton)
         With MoveSectionDownButton
             .FaceId = 40
             .TooltipText = "Move Section Down"
@@ -113,7 +113,7 @@ Module DalrefenCommandBar
             .Style = MsoButtonStyle.msoButtonIcon
         End With
 
-        FormatTPButton = ttt.Controls.Add(Type:=MsoControlType.msoControlButton)
+        FormatTPButton = DalrefenToolbar.Controls.Add(Type:=MsoControlType.msoControlButton)
         With FormatTPButton
             .FaceId = 964
             .TooltipText = "Format Testplan"

@@ -151,15 +151,14 @@ Module EditorSupport
                                      ByVal UpdatedSectionNumber As String, ByVal UpdatedSectionLevel As Integer, ByVal Increment As Integer)
         ' ------- Local variables -------
         Dim CurrentLevel As Integer
-        Dim SectionNum, CurrentSectionNum As String
+        Dim SectionNum, CurrentSheetName As String
         Dim IsFirstSheet As Boolean
         Dim CurRow As Long
         Dim TabData As TestplanSupport.TabDataT
 
         TabData = GetTabDetails(SheetName)
-        ' CurrentSectionNum holds the sheet being processed, not a section number, and it moves to
-        ' each following tab when level-1 numbers change.
-        CurrentSectionNum = SheetName
+        ' CurrentSheetName moves to each following tab when level-1 numbers change.
+        CurrentSheetName = SheetName
         SectionNum = UpdatedSectionNumber
         CurrentLevel = UpdatedSectionLevel
 
@@ -180,7 +179,7 @@ ProcessAllSheets:
 
         ' --------------- Process this testplan -------------------------------------
 ProcessTestplan:
-        SectionNum = GetCellValue(CurrentSectionNum, CurRow, TPStartColumn)
+        SectionNum = GetCellValue(CurrentSheetName, CurRow, TPStartColumn)
         If (IsSectionNumber(SectionNum)) Then
             CurrentLevel = GetNumberLevels(SectionNum)
             ' With Increment -1, a level-1 row "4" becomes "3"; deeper same-level rows change only
@@ -193,16 +192,16 @@ ProcessTestplan:
                 If (CurrentLevel = 1) Then
                     ' If the level is 1, then the section number is just an integer, 
                     ' we need to modify the end number in this case
-                    SetCellValue(CurrentSectionNum, CurRow, TPStartColumn, "'" & CStr(CDbl(SectionNum) + Increment))
+                    SetCellValue(CurrentSheetName, CurRow, TPStartColumn, "'" & CStr(CDbl(SectionNum) + Increment))
                 Else
                     ' If it is another level, then we need to modify the last sub-number
-                    SetCellValue(CurrentSectionNum, CurRow, TPStartColumn, "'" & GetParentSection(SectionNum) & "." & CStr(CDbl(GetChildSection(SectionNum)) + Increment))
+                    SetCellValue(CurrentSheetName, CurRow, TPStartColumn, "'" & GetParentSection(SectionNum) & "." & CStr(CDbl(GetChildSection(SectionNum)) + Increment))
                 End If
                 ' The new value becomes the prefix for the deeper rows that follow, so children of
                 ' a renumbered section follow it.
-                UpdatedSectionNumber = GetCellValue(CurrentSectionNum, CurRow, TPStartColumn)
+                UpdatedSectionNumber = GetCellValue(CurrentSheetName, CurRow, TPStartColumn)
             ElseIf (CurrentLevel > UpdatedSectionLevel) Then
-                SetCellValue(CurrentSectionNum, CurRow, TPStartColumn, "'" & UpdatedSectionNumber & GetLevelPostFix(SectionNum, UpdatedSectionLevel))
+                SetCellValue(CurrentSheetName, CurRow, TPStartColumn, "'" & UpdatedSectionNumber & GetLevelPostFix(SectionNum, UpdatedSectionLevel))
             Else
                 ' A row above the changed level closes the affected range.
                 GoTo FinishSheetProcessing
@@ -219,11 +218,11 @@ FinishSheetProcessing:
         If (UpdatedSectionLevel <> 1) Then Exit Sub
         IsFirstSheet = False
         TabData.TabNum += 1
-        CurrentSectionNum = GetTabName(TabData)
-        If (Not String.IsNullOrEmpty(CurrentSectionNum)) Then
+        CurrentSheetName = GetTabName(TabData)
+        If (Not String.IsNullOrEmpty(CurrentSheetName)) Then
             ' The walk stops at the first tab with no name or where LocateTestPlan fails, and
             ' later sheets are left as they are. Otherwise the globals now describe that sheet.
-            If LocateTestPlan(CurrentSectionNum, False) Then GoTo ProcessAllSheets
+            If LocateTestPlan(CurrentSheetName, False) Then GoTo ProcessAllSheets
         End If
 
         ' --------------- Exit from the operation -----------------------------

@@ -324,16 +324,16 @@ Friend Module ExcelObjectsHandlers
         End Try
     End Function
 
-    Public Function InsertColumn(ByVal SheetName As String, ByVal newRowLoc As Long) As Boolean
+    Public Function InsertColumn(ByVal SheetName As String, ByVal newColumnLoc As Long) As Boolean
         ' Column number to letters: 3 gives "C" and 28 gives "AB", so the range string for 3 is
         ' "C:C". It is worked out before the Try and before the location is checked.
-        Dim strColName As String = TestplanSupport.GetColumnString(CInt(newRowLoc))
+        Dim strColName As String = TestplanSupport.GetColumnString(CInt(newColumnLoc))
 
         Try
             SetUSCultureInfo()
 
             'Ensure argument values are good.
-            If ValidRowOrColumnLoc(newRowLoc) = True AndAlso (SheetName <> Nothing) Then
+            If ValidRowOrColumnLoc(newColumnLoc) = True AndAlso (SheetName <> Nothing) Then
                 ' Inserts a whole column before the given one and shifts existing columns right.
                 AddInGlobalVariables.ExcelApplication.Sheets(SheetName).Columns(strColName & ":" & strColName).EntireColumn.Insert()
                 Return True

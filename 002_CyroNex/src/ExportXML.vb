@@ -14,12 +14,12 @@ Module ExportXML
     ''' For example, 3 gives three tab characters; 0 or less gives an empty string.
     ''' </summary>
     Private Function AddTabs(ByVal NumberOfTabs As Integer) As String
-        Dim tmp As String
-        tmp = ""
-        For temp As Integer = 1 To NumberOfTabs
-            tmp = tmp & vbTab
+        Dim Tabs As String
+        Tabs = ""
+        For TabIndex As Integer = 1 To NumberOfTabs
+            Tabs = Tabs & vbTab
         Next
-        AddTabs = tmp
+        AddTabs = Tabs
     End Function
 
     Private Function AddXMLComment(CommentString As String) As String

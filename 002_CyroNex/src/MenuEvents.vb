@@ -196,14 +196,14 @@ Module MenuEvents
             Dim TPName As String
             Dim UCDBtFilePath As String
             Dim BackAnnCBData As BackAnnCBDataT
-            Dim CurentTestName As String
+            Dim CurentSheet As String
 
-            CurentTestName = GetActiveSheetName()
+            CurentSheet = GetActiveSheetName()
 
-            If (LocateTestPlan(CurentTestName, True) = False) Then
+            If (LocateTestPlan(CurentSheet, True) = False) Then
                 Exit Sub
             End If
-            TPName = GetTabDetails(CurentTestName).TPName
+            TPName = GetTabDetails(CurentSheet).TPName
 
             UCDBtFilePath = OpenFile("UCDB files (*.ucdb)|*.ucdb|All files (*.*)|*.*")
             If String.IsNullOrEmpty(UCDBtFilePath) Then Exit Sub
@@ -215,13 +215,13 @@ Module MenuEvents
             BackAnnCBData.TotalObjects = Nothing
             ' Success is recognised only by this exact text in the tool's output.
             If ResultStr.Contains("Coverage extraction completed successfully.") Then
-                BackAnnCBData.CoverageColumnPos = FindColumnNumber(CurentTestName, "Coverage", TPStartRow)
+                BackAnnCBData.CoverageColumnPos = FindColumnNumber(CurentSheet, "Coverage", TPStartRow)
                 ' A missing column is appended after the last used column with this header.
                 If (BackAnnCBData.CoverageColumnPos = -1) Then
                     BackAnnCBData.CoverageColumnPos = TPLastColumn + 1
                     InsertTPColumn(TPName, "Coverage", BackAnnCBData.CoverageColumnPos, False)
                 End If
-                BackAnnCBData.ObjectsColumnPos = FindColumnNumber(CurentTestName, "Objects", TPStartRow)
+                BackAnnCBData.ObjectsColumnPos = FindColumnNumber(CurentSheet, "Objects", TPStartRow)
                 If (BackAnnCBData.ObjectsColumnPos = -1) Then
                     BackAnnCBData.ObjectsColumnPos = TPLastColumn + 1
                     InsertTPColumn(TPName, "Objects", BackAnnCBData.ObjectsColumnPos, False)
@@ -268,12 +268,12 @@ Module MenuEvents
         Try
             Dim CoverageColumnPos, ObjectsColumnPos As Integer
             Dim row As Long
-            Dim CurentTestName, TPName As String
+            Dim CurentSheet, TPName As String
 
             Try
                 SetExcelScreenUpdating(False)
-                CurentTestName = GetActiveSheetName()
-                CurrentSheetDetails = GetTabDetails(CurentTestName)
+                CurentSheet = GetActiveSheetName()
+                CurrentSheetDetails = GetTabDetails(CurentSheet)
                 TPName = CurrentSheetDetails.TPName
                 ' TabNum 0 makes GetTabName walk the plan's tabs from the first one.
                 CurrentSheetDetails.TabNum = 0
@@ -283,8 +283,8 @@ Module MenuEvents
 
                 ' Column positions are read from the active sheet and reused on every tab of the
                 ' plan.
-                CoverageColumnPos = FindColumnNumber(CurentTestName, "Coverage", TPStartRow)
-                ObjectsColumnPos = FindColumnNumber(CurentTestName, "Objects", TPStartRow)
+                CoverageColumnPos = FindColumnNumber(CurentSheet, "Coverage", TPStartRow)
+                ObjectsColumnPos = FindColumnNumber(CurentSheet, "Objects", TPStartRow)
                 ' Proceeds when at least one of the two columns exists; a -1 position is skipped
                 ' below.
                 If (CoverageColumnPos = -1 And ObjectsColumnPos = -1) Then
@@ -322,12 +322,12 @@ Module MenuEvents
         Dim LinkJob As New UCDBLinkRecord()
 
         Try
-            Dim CurentTestName As String = GetActiveSheetName()
-            If LocateTestPlan(CurentTestName, True) = False Then
+            Dim CurentSheet As String = GetActiveSheetName()
+            If LocateTestPlan(CurentSheet, True) = False Then
                 Exit Sub
             End If
 
-            Dim TPName As String = GetTabDetails(CurentTestName).TPName
+            Dim TPName As String = GetTabDetails(CurentSheet).TPName
             ' When a link exists, only an answer of No leaves it as it is. Yes goes on to
             ' AddUCDBLinkRecord.
             If LinkJob.GetUCDBLinkRecord(TPName) Then

@@ -334,7 +334,7 @@ Partial Friend Class UCDBLinkForm
 		UpdateLinkFilePath()
 	End Sub
 	
-	Private Sub UCDBLinkForm_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.FormClosing
+	Private Sub UCDBLinkForm_FormClosing(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.FormClosing
 		Try
 			If BinProcess IsNot Nothing Then
 				' "exit" asks a running parser to end its command loop. Errors here are ignored so
@@ -506,7 +506,7 @@ Partial Friend Class UCDBLinkForm
 	End Sub
 	
 	Private Sub UCDBLinkForm_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
-		Dim routineName As String = "UCDBLinkForm_FormClosing"
+		Dim routineName As String = "UCDBLinkForm_FormClosed"
 		
 		Try
 			If BinDialog IsNot Nothing Then

@@ -58,9 +58,9 @@ Class UCDBLinkRecord
 
         Dim CurrCell_UntabedSheetName As String
 
-        Dim FoundLastModifiedDate As Boolean
+        Dim FoundLinkRecord As Boolean
 
-        FoundLastModifiedDate = False
+        FoundLinkRecord = False
 
         ' For strings, "= Nothing" is also true for "", so an empty name returns False here.
         ' Without this check, an empty name would match the first blank row.
@@ -77,19 +77,19 @@ Class UCDBLinkRecord
             CurrCell_UntabedSheetName = GetCellValue(LinkDetailsSheetName, CurrRow, UntabedSheetNameColumn)
 
             If CurrCell_UntabedSheetName = UntabedSheetName Then
-                FoundLastModifiedDate = True
+                FoundLinkRecord = True
                 Exit Do
             End If
 
         Loop Until CurrCell_UntabedSheetName = Nothing
 
-        If FoundLastModifiedDate Then
+        If FoundLinkRecord Then
             _LastModifiedDate = GetCellValue(LinkDetailsSheetName, CurrRow, UCDBFileLastModifiedColumn)
             _LinkDirectory = GetCellValue(LinkDetailsSheetName, CurrRow, LinkDirectoryPathColumn)
             _UCDBFilePath = GetCellValue(LinkDetailsSheetName, CurrRow, UCDBFilePathColumn)
         End If
 
-        GetUCDBLinkRecord = FoundLastModifiedDate
+        GetUCDBLinkRecord = FoundLinkRecord
 
     End Function
 
@@ -167,23 +167,23 @@ Class UCDBLinkRecord
 
         Dim CurrRow As Long
         Dim UCDBFilePath As String
-        Dim FoundLastModifiedDate As Boolean
+        Dim FoundLinkRecord As Boolean
 
         CurrRow = 0
 
-        FoundLastModifiedDate = False
+        FoundLinkRecord = False
 
         Do
             CurrRow = CurrRow + 1
             CurrCell_UntabedSheetName = GetCellValue(LinkDetailsSheetName, CurrRow, UntabedSheetNameColumn)
 
             If CurrCell_UntabedSheetName = UntabedSheetName Then
-                FoundLastModifiedDate = True
+                FoundLinkRecord = True
                 Exit Do
             End If
         Loop Until CurrCell_UntabedSheetName = Nothing
 
-        If Not FoundLastModifiedDate Then
+        If Not FoundLinkRecord Then
             If ReportStatus Then MsgBox("No link record found for the current testplan")
             Exit Sub
         End If
