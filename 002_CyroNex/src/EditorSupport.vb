@@ -74,7 +74,7 @@ Module EditorSupport
     Private Function IsAllSubSectionSelected(ByVal SheetName As String, ByRef MarkedRows() As Long, ByRef SelectedRows() As Long) As Boolean
         ' ------------------------- Local variables --------------------
         Dim CurrentLevel As Integer
-        Dim CurrentSectionNumber, CurrentSelectEntry As String
+        Dim CurrentSectionNumber As String
         Dim Result As Boolean
         Dim Found As Boolean
         Dim SecLevel As Integer
@@ -482,7 +482,6 @@ FinishSheetProcessing:
     ' columns as they should be located after all other columns.
     Public Sub InsertTPColumn(ByVal SheetName As String, ByVal ColumnName As String, ByVal ColumnPosition As Integer, Optional ByVal BoldColumnTitle As Boolean = True)
         ' ------------- Local variables -----------------------
-        Dim NewColumnName As String
         Dim TabData As TestplanSupport.TabDataT
 
         ' ------------ Ignore invalid input ---------------------

@@ -177,7 +177,7 @@ Friend Module ExcelObjectsHandlers
     Public Function GetActiveWorkbookSheetCount() As Integer
         Try
             SetUSCultureInfo()
-            Return CType(AddInGlobalVariables.ExcelApplication.ActiveWorkbook, Excel.Workbook).Sheets.Count
+            Return AddInGlobalVariables.ExcelApplication.ActiveWorkbook.Sheets.Count
         Catch objException As Exception
             ExceptionHandler.HandleException(objException, Nothing)
             Return -1
@@ -189,7 +189,7 @@ Friend Module ExcelObjectsHandlers
     Public Function GetSheetName(ByVal SheetNumber As Integer) As String
         Try
             SetUSCultureInfo()
-            Return CType(AddInGlobalVariables.ExcelApplication.ActiveWorkbook, Excel.Workbook).Sheets(SheetNumber).Name()
+            Return AddInGlobalVariables.ExcelApplication.ActiveWorkbook.Sheets(SheetNumber).Name()
         Catch objException As Exception
             ExceptionHandler.HandleException(objException, Nothing)
             Return Nothing
@@ -447,7 +447,7 @@ Friend Module ExcelObjectsHandlers
     Public Function GetActiveWorkbookName() As String
         Try
             SetUSCultureInfo()
-            Return CType(AddInGlobalVariables.ExcelApplication.ActiveWorkbook, Excel.Workbook).Name
+            Return AddInGlobalVariables.ExcelApplication.ActiveWorkbook.Name
         Catch objException As Exception
             ExceptionHandler.HandleException(objException, Nothing)
             Return Nothing
@@ -517,7 +517,7 @@ Friend Module ExcelObjectsHandlers
     Public Function GetActiveWorkBookFullName() As String
         Try
             SetUSCultureInfo()
-            Return CType(AddInGlobalVariables.ExcelApplication.ActiveWorkbook, Excel.Workbook).FullName
+            Return AddInGlobalVariables.ExcelApplication.ActiveWorkbook.FullName
         Catch objException As Exception
             Return Nothing
         Finally
@@ -818,7 +818,7 @@ Friend Module ExcelObjectsHandlers
             SetUSCultureInfo()
             ' ToOle gives the BGR integer that Excel's Color property expects. Color.Red becomes
             ' 255 and Color.Blue becomes 16711680.
-            TargetRange.Interior.Color = Integer.Parse(CStr(System.Drawing.ColorTranslator.ToOle(NewColor)))
+            TargetRange.Interior.Color = System.Drawing.ColorTranslator.ToOle(NewColor)
         Catch objException As Exception
             ExceptionHandler.HandleException(objException, Nothing)
         Finally
@@ -851,7 +851,7 @@ Friend Module ExcelObjectsHandlers
     Public Function GetActiveWorkbookPath() As String
         Try
             SetUSCultureInfo()
-            Return CType(AddInGlobalVariables.ExcelApplication.ActiveWorkbook, Excel.Workbook).Path()
+            Return AddInGlobalVariables.ExcelApplication.ActiveWorkbook.Path()
         Catch objException As Exception
             ExceptionHandler.HandleException(objException, Nothing)
             Return Nothing
@@ -913,7 +913,7 @@ Friend Module ExcelObjectsHandlers
         Try
             SetUSCultureInfo()
 
-            Return CType(AddInGlobalVariables.ExcelApplication.ActiveWorkbook, Excel.Workbook).FullName
+            Return AddInGlobalVariables.ExcelApplication.ActiveWorkbook.FullName
         Catch objException As Exception
             Return Nothing
         Finally

@@ -64,7 +64,6 @@ Module GUISupport
         Dim R As Integer
         Dim G As Integer
         Dim B As Integer
-        Dim OutputColor As Color
 
         R = CInt(ExcelColor Mod 256)
 
@@ -76,8 +75,7 @@ Module GUISupport
         ExcelColor = ExcelColor \ 256
         B = CInt(ExcelColor Mod 256)
 
-        OutputColor = Color.FromArgb(R, G, B)
-        Return OutputColor
+        Return Color.FromArgb(R, G, B)
     End Function
 
     Public Sub SelectedItemsToStrArray(ByRef SelectedItems As System.Windows.Forms.ListBox.SelectedObjectCollection, ByRef StrArray As String())

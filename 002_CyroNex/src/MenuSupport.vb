@@ -168,7 +168,7 @@ Module MenuSupport
             While (file.EndOfStream = False)
                 ALineRead = file.ReadLine
                 ' Fields are separated by character 30, the ASCII record separator.
-                TmpStringArr = GetValuesSepFromString(ALineRead, CChar(Chr(30)))
+                TmpStringArr = GetValuesSepFromString(ALineRead, Chr(30))
                 If (CallBackFunc(UserData, TmpStringArr) = False) Then
                     Return True
                 End If

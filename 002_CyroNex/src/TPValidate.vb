@@ -752,7 +752,7 @@ Friend Module TPValidate
                 "If you want to continue exporting to " & ExportFormat & ", press Yes." & vbNewLine & _
                 "If you want to view validation results, press No." & vbNewLine & _
                 "To abort operation, press Cancel", _
-                vbOKCancel Or vbAbortRetryIgnore Or MsgBoxStyle.Information, "Warning")
+                vbYesNoCancel Or MsgBoxStyle.Information, "Warning")
 
             If Ans = MsgBoxResult.Yes Then
 

@@ -206,7 +206,6 @@ Partial Friend Class ValidationReportForm
     End Sub
 
     Private Sub ReValidateButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ReValidateButton.Click
-        Log = Nothing
         ' Re-runs the check on the sheet given to the constructor and rebuilds the whole view from
         ' the new log.
         Log = TPValidate.Validate(ValidationSheetName)
