@@ -59,7 +59,7 @@ Public Class CustimizedInstaller
                 Dim version As Double
                 ' Only subkeys whose names parse as numbers, such as "12.0", are treated as Office
                 ' versions. All other subkeys are skipped.
-                If ((Double.TryParse(OfficeRegKeyName, version) = True)) Then
+                If Double.TryParse(OfficeRegKeyName, version) Then
                     Dim ExcelOptionsRegKey As Microsoft.Win32.RegistryKey = RegistrySupport.OpenCurrentUserReg("Software\Microsoft\Office\" & OfficeRegKeyName & "\Excel\Options", True)
                     Dim ExcelAddInManagerKey As Microsoft.Win32.RegistryKey = RegistrySupport.OpenCurrentUserReg("Software\Microsoft\Office\" & OfficeRegKeyName & "\Excel\Add-in Manager", True)
 
@@ -136,9 +136,8 @@ Public Class CustimizedInstaller
     ''' </summary>
     Private Sub UninstallBeta1Version()
 
-        Dim RegPath As String = vbNullString
         Dim InstallDir As String = Nothing
-        Dim Key As String = Nothing
+        Dim ComDllPath As String = Nothing
         Dim AddInsReg As Microsoft.Win32.RegistryKey = Nothing
         Dim AddInReg As Microsoft.Win32.RegistryKey = Nothing
 
@@ -157,7 +156,7 @@ Public Class CustimizedInstaller
             End If
             ' Both values are read before the subtree is deleted, because they are gone
             ' afterwards.
-            Key = RegistrySupport.GetKeyValue(AddInReg, "ComDllPath")
+            ComDllPath = RegistrySupport.GetKeyValue(AddInReg, "ComDllPath")
             InstallDir = RegistrySupport.GetKeyValue(AddInReg, "InstallPath")
             RegistrySupport.CloseRegKey(AddInReg)
             ' The registry entry is removed before regasm runs. It stays removed even if
@@ -166,7 +165,7 @@ Public Class CustimizedInstaller
 
             ' This uses the regasm from the current runtime directory, not the Framework64 one.
             ' The stored path is quoted, as it may hold spaces.
-            MenuSupport.RunCommand(GetRegAsmPath(), "/u """ & Key & """", InstallDir)
+            MenuSupport.RunCommand(GetRegAsmPath(), "/u """ & ComDllPath & """", InstallDir)
 
             ' The directory is deleted only after unregistering, because regasm needs the DLL
             ' file.

@@ -27,14 +27,14 @@ Module MenuSupport
                 Dim ErrorReading As System.Threading.Tasks.Task(Of String) = proc.StandardError.ReadToEndAsync()
                 Dim Output As String = proc.StandardOutput.ReadToEnd
                 proc.WaitForExit()
-                Dim Output2 As String = ErrorReading.Result
+                Dim ErrorOutput As String = ErrorReading.Result
 
                 ' When standard output is empty, only standard error is returned. Otherwise both
                 ' are returned, joined by CRLF.
                 If String.IsNullOrEmpty(Output) Then
-                    Return Output2
+                    Return ErrorOutput
                 Else
-                    Return Output & vbCrLf & Output2
+                    Return Output & vbCrLf & ErrorOutput
                 End If
             Else
                 ' A failed start returns a message string, which callers cannot tell apart from

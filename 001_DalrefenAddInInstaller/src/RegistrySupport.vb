@@ -98,8 +98,7 @@ Module RegistrySupport
             ' The key opens read-only unless Writable is passed.
             Return ParentReg.OpenSubKey(ChildRegKeyName, Writable)
         Catch ex As Exception
-            Dim Reg As Microsoft.Win32.RegistryKey = Nothing
-            Return Reg
+            Return Nothing
         End Try
     End Function
 
@@ -109,8 +108,7 @@ Module RegistrySupport
             ' writable.
             Return ParentReg.CreateSubKey(ChildRegKeyName)
         Catch ex As Exception
-            Dim Reg As Microsoft.Win32.RegistryKey = Nothing
-            Return Reg
+            Return Nothing
         End Try
     End Function
     ''' <summary>
