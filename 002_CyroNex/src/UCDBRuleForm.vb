@@ -1013,8 +1013,14 @@ Friend Class UCDBRuleForm
                         End If
                     ElseIf TypeComboBox.SelectedIndex = 3 OrElse TypeComboBox.SelectedIndex = 5 Then
                         FillComboBoxFromFile(ComboBox1, UCDBLinkData.LinkDirectory + "\DU")
+                        If String.IsNullOrEmpty(DUName) = False Then
+                            ComboBox1.Text = DUName
+                        End If
                     ElseIf TypeComboBox.SelectedIndex = 4 OrElse TypeComboBox.SelectedIndex = 6 Then
                         FillComboBoxFromFile(ComboBox1, UCDBLinkData.LinkDirectory + "\Instance")
+                        If String.IsNullOrEmpty(InstanceName) = False Then
+                            ComboBox1.Text = InstanceName
+                        End If
                     ElseIf TypeComboBox.SelectedIndex = 7 Then
                         FillComboBoxFromFile(ComboBox1, UCDBLinkData.LinkDirectory + "\GlobalAttr")
                     End If
@@ -1039,6 +1045,10 @@ Friend Class UCDBRuleForm
                     ElseIf TypeComboBox.SelectedIndex = 4 Then  'COVERAGE
                         ' ComboBox2 chooses whether box 4 lists DU or instance names.
                         FillComboBoxFromFile(ComboBox4, UCDBLinkData.LinkDirectory + If(ComboBox2.SelectedIndex = 1, "\Instance", "\DU"))
+                        Dim PickedName As String = If(ComboBox2.SelectedIndex = 1, InstanceName, DUName)
+                        If String.IsNullOrEmpty(PickedName) = False Then
+                            ComboBox4.Text = PickedName
+                        End If
                     End If
                 End If
             End If

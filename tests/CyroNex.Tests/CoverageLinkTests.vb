@@ -247,10 +247,12 @@ Public Class CoverageLinkTests
     End Sub
 
     <Fact>
-    Public Sub LinkEntryWorksOnTheFormsThreadRulesNameThePickedTestAndADesignUnitShowsItsBinsFromItsPlansUCDB()
+    Public Sub LinkEntryWorksOnTheFormsThreadRulesNameThePickedTestOrDesignUnitAndADesignUnitShowsItsBinsFromItsPlansUCDB()
         Using Host As New AddInHost(Settings:=29)
             Host.Plan("Section|Title|Link|Type", "1|First||")
-            Link(Host)
+            Dim TwoUnits = IO.Path.Combine(Host.Scratch, "two-units.ucdb")
+            IO.File.WriteAllText(TwoUnits, IO.File.ReadAllText(Sample) & String.Join(vbTab, "object", "DU", "work.dma", "dma", "60", "", "") & vbLf)
+            Link(Host, TwoUnits)
             LinkOtherPlan(Host)
             Dim Form = OpenLinkEntry(Host)
             Dim Types = Dialogs.Find(Of ListBox)(Form, "CoverageTypeListBox"), Values = Dialogs.Find(Of ListBox)(Form, "LinkValuesListBox")
@@ -269,7 +271,16 @@ Public Class CoverageLinkTests
 
             Dialogs.Focus(Form)
             Types.SelectedItem = "DU"
-            Dialogs.WaitFor(Function() Values.Items.Count = 1)
+            Dialogs.WaitFor(Function() Values.Items.Contains("work.dma"))
+            Values.SelectedItem = "work.dma"
+            Dialogs.Find(Of Button)(Form, "AddRuleButton").PerformClick()
+            Rule = Application.OpenForms.OfType(Of UCDBRuleForm)().Single()
+            Dialogs.Focus(Rule)
+            Dialogs.Find(Of Button)(Rule, "AddButton").PerformClick()
+            Dialogs.Find(Of Button)(Rule, "DoneButton").PerformClick()
+            Assert.Equal("COVERAGE:RECURSIVE:DU:TOTAL:s:work.dma", Host.Cell(4, 4).Split(CChar(vbLf)).Last())
+
+            Dialogs.Focus(Form)
             Values.SelectedItem = "work.alu"
             Dialogs.Find(Of Button)(Form, "ShowBinsButton").PerformClick()
             Dim Bins = Application.OpenForms.OfType(Of UCDBBinLinkForm)().Single()
